@@ -1,0 +1,402 @@
+Imports System.Xml
+Imports System.IO
+
+''' <summary>
+''' Builds the new settings file by walking the element structure of SCRUBBER_FILE and filling
+''' attribute values from SCRUBDED_FILE at the same element path.
+''' </summary>
+Module modBuildSDVFile
+
+#Region "Build New SDV File"
+
+    ''' <summary>
+    ''' The output is written as plain text, not serialised from an XmlDocument, so every tag,
+    ''' attribute quote and line break below is added by hand. Nesting goes at most five levels
+    ''' below the root.
+    ''' </summary>
+    Public Sub SDVBuildFile()
+
+        Dim objSDVdoc As New XmlDocument
+        Dim objScrubbedDoc As New XmlDocument
+        Dim objNewSDVDoc As New XmlDocument
+        Dim ProgParent As XmlNode, ProgChild As XmlNode
+        Dim subprogChild As XmlNode, subprogParent As XmlNode
+        Dim subprogGrandchild As XmlNode
+        Dim docChild As XmlNode
+        Dim fieldNode As XmlNode, fieldChild As XmlNode
+        Dim sdvAttrib As XmlAttribute
+        Dim xstrval As String = ""
+        Dim objFiles As System.IO.File
+        Dim objNewSDVFile As System.IO.StreamWriter
+
+        Dim hasFiles As Boolean = True
+        Dim hasLegal As Boolean = False
+
+
+
+        ' With no edited copy named, the new file is placed beside the template, with "NEW" joined
+        ' to the name taken before ".xml".
+        If SCRUBDED_FILE = "" Then
+            NEWSDV_FILE = SubStrBefore(SCRUBBER_FILE, ".xml") & "NEW.xml"
+        Else
+            ' An empty folder setting means the current working directory.
+            If TEMPSCRUB_FOLDER = "" Then TEMPSCRUB_FOLDER = "."
+            ' The new file keeps the edited copy's file name but is written into the temp folder.
+            NEWSDV_FILE = TEMPSCRUB_FOLDER & "\" & SubStrAfterLast(SCRUBDED_FILE, "\")
+        End If
+
+
+        ' This must come after the NEWSDV_FILE choice above, because that branch tests for the
+        ' empty name. With no edited copy, the template is its own value source, so each attribute
+        ' keeps the template's value.
+        If SCRUBDED_FILE = "" Then SCRUBDED_FILE = SCRUBBER_FILE
+
+        ' CreateText is Shared, so the unassigned variable only qualifies the call. It creates the
+        ' file, or overwrites an existing one, as UTF-8.
+        objNewSDVFile = objFiles.CreateText(NEWSDV_FILE)
+
+        ' This header is written by hand because the declaration and comments of the template are
+        ' skipped below.
+        objNewSDVFile.Write("<?xml version=""1.0"" encoding=""utf-8"" ?>" & Chr(13) & Chr(10))
+        objNewSDVFile.Write("<!--  " & Chr(13) & Chr(10))
+        objNewSDVFile.Write("      DTD Added SytatoDocs 5.1.10" & Chr(13) & Chr(10))
+        objNewSDVFile.Write("      Encoding Declaration Added " & Chr(13) & Chr(10))
+        objNewSDVFile.Write("  -->" & Chr(13) & Chr(10))
+        objNewSDVFile.Write("<!--  " & Chr(13) & Chr(10))
+        objNewSDVFile.Write("      Nodes Added 5.1.10 " & Chr(13) & Chr(10))
+        objNewSDVFile.Write("      813-822,899, 906-915,999, 1211-1220,1299, 1312-1321,1399 Added - " & Chr(13) & Chr(10))
+        objNewSDVFile.Write("      Attributes added programmatically" & Chr(13) & Chr(10))
+        objNewSDVFile.Write("  -->" & Chr(13) & Chr(10))
+        objNewSDVFile.WriteLine()
+
+        '------------OPEN FILES
+        objSDVdoc.Load(SCRUBBER_FILE)
+        ' A load failure here is outside the Try below, so it goes to the caller after the header
+        ' is already written.
+        objScrubbedDoc.Load(SCRUBDED_FILE)
+
+
+        ' Any exception in the walk closes the writer and stops. The file keeps only what was
+        ' written up to that point.
+        Try
+            For Each ProgParent In objSDVdoc.ChildNodes
+
+                ' Only the root element gets past this test. The template's declaration and
+                ' top-level comments are replaced by the header above.
+                If ProgParent.Name = "xml" Or ProgParent.Name = "#comment" Then GoTo NextParent
+
+                ' The root is written with no attributes.
+                objNewSDVFile.WriteLine("<" & ProgParent.Name & ">" & Chr(13) & Chr(10))
+                '------BUILDING ROOT NODE ON NEW SDV FILE
+                If ProgParent.HasChildNodes Then
+
+                    ' The element names come from the template, so the new file follows its layout
+                    ' and not the edited copy's.
+                    For Each ProgChild In objSDVdoc.SelectNodes("//" & ProgParent.Name & "/*")
+
+                        ' The tag is left open so the attributes can follow. At this level each
+                        ' attribute goes on its own line.
+                        objNewSDVFile.Write(vbTab & "<" & ProgChild.Name & " ")
+
+                        '----------Write Parent Node Attributes to File
+                        If ProgChild.Attributes.Count > 0 Then
+                            For Each sdvAttrib In ProgChild.Attributes
+                                objNewSDVFile.Write(Chr(13) & Chr(10))
+                                ' The value is looked up by the same path in the edited copy. When
+                                ' siblings share a name, only the first match is used.
+                                subprogParent = objScrubbedDoc.SelectSingleNode("//" & ProgParent.Name & "/" & ProgChild.Name)
+
+                                ' A missing node gives an empty value. A missing attribute makes
+                                ' GetNamedItem return Nothing, and reading its Value throws, which
+                                ' is caught below. Either way the template's attribute name is
+                                ' still written.
+                                If IsNothing(subprogParent) Then
+                                    xstrval = Nothing
+                                Else
+                                    Try
+                                        xstrval = subprogParent.Attributes.GetNamedItem(sdvAttrib.Name).Value
+                                    Catch ex As Exception
+                                        xstrval = Nothing
+                                    End Try
+                                End If
+
+                                objNewSDVFile.Write(sdvAttrib.Name & "=""" & XmlEncode(xstrval) & """")
+                            Next
+                        End If
+
+                        ' HasChildNodes counts text nodes too, so an element with only text also
+                        ' takes this branch.
+                        If ProgChild.HasChildNodes Then   '----------Is Parent Node a Parent??
+                            objNewSDVFile.Write(">" & Chr(13) & Chr(10))
+                            For Each subprogChild In objSDVdoc.SelectNodes("//" & ProgChild.Name & "/*")
+                                '----DO SAME FOR GRANDCHILD NODES
+                                '------BUILDING PARENT NODE ON NEW SDV FILE
+                                objNewSDVFile.Write(vbTab & vbTab & "<" & subprogChild.Name & " ")
+                                If subprogChild.Attributes.Count > 0 Then
+                                    For Each sdvAttrib In subprogChild.Attributes
+                                        objNewSDVFile.Write(" ")
+                                        subprogParent = objScrubbedDoc.SelectSingleNode("//" & ProgParent.Name & "/" & ProgChild.Name & "/" & subprogChild.Name)
+
+                                        If IsNothing(subprogParent) Then
+                                            xstrval = Nothing
+                                        Else
+                                            Try
+                                                xstrval = subprogParent.Attributes.GetNamedItem(sdvAttrib.Name).Value
+                                            Catch ex As Exception
+                                                xstrval = Nothing
+                                            End Try
+                                        End If
+
+                                        objNewSDVFile.Write(sdvAttrib.Name & "=""" & XmlEncode(xstrval) & """")
+                                        ' This reads the template's value, not the edited copy's.
+                                        ' In Visual Basic an empty string equals Nothing. The flag
+                                        ' is never set back to True, so it stays False for every
+                                        ' later element.
+                                        If sdvAttrib.Name = "files" And sdvAttrib.Value = Nothing Then
+                                            hasFiles = False
+                                        End If
+                                    Next
+                                End If
+
+                                ' This is the edited copy's counterpart. It supplies the text
+                                ' fallback below and the document list in the "documents" branch.
+                                subprogGrandchild = objScrubbedDoc.SelectSingleNode("//" & ProgParent.Name & "/" & ProgChild.Name & "/" & subprogChild.Name)
+
+                                ' And binds tighter than Or, so this reads: (template text and not
+                                ' "documents") or (counterpart exists and not "documents"). A
+                                ' "documents" element never takes this branch.
+                                If subprogChild.InnerText <> "" And subprogChild.Name <> "documents" Or (Not (IsNothing(subprogGrandchild))) And subprogChild.Name <> "documents" Then
+                                    objNewSDVFile.Write(">")
+
+                                    If subprogChild.Name <> "documents" Then
+
+                                        ' Template text wins. The edited copy's text is used only
+                                        ' when the template's text is empty.
+                                        If subprogChild.InnerText <> Nothing Then
+                                            objNewSDVFile.Write(XmlEncode(subprogChild.InnerText))
+                                        ElseIf subprogGrandchild.InnerText <> Nothing Then
+                                            objNewSDVFile.Write(XmlEncode(subprogGrandchild.InnerText))
+                                        End If
+
+                                        objNewSDVFile.Write("</" & subprogChild.Name & ">" & Chr(13) & Chr(10))
+                                    Else
+                                        objNewSDVFile.Write(Chr(13) & Chr(10))
+                                    End If
+
+                                ElseIf subprogChild.Name = "documents" Then
+                                    If hasFiles = False And subprogGrandchild.HasChildNodes = False Then
+                                        objNewSDVFile.Write(" ")
+                                    Else
+                                        objNewSDVFile.Write(">")
+                                    End If
+
+                                    ' The children of "documents" come from the edited copy and
+                                    ' not the template, so its whole document list carries over.
+                                    If subprogGrandchild.HasChildNodes Then
+                                        For Each subprogParent In objScrubbedDoc.SelectNodes("//" & ProgParent.Name & "/" & ProgChild.Name & "/" & subprogChild.Name & "/*")
+                                            objNewSDVFile.Write(vbTab & vbTab & vbTab & "<" & subprogParent.Name)
+
+                                            '--write out attributes for subgrandchildren
+                                            If subprogParent.Attributes.Count > 0 Then
+                                                For Each sdvAttrib In subprogParent.Attributes
+                                                    objNewSDVFile.Write(" ")
+
+                                                    ' The lookup goes by element name, so same-named
+                                                    ' siblings all receive the first sibling's attribute
+                                                    ' values.
+                                                    subprogGrandchild = objScrubbedDoc.SelectSingleNode("//" & ProgParent.Name & "/" & ProgChild.Name & "/" & subprogChild.Name & "/" & subprogParent.Name)
+                                                    If IsNothing(subprogGrandchild) Then
+                                                        xstrval = Nothing
+                                                    Else
+                                                        Try
+                                                            xstrval = subprogGrandchild.Attributes.GetNamedItem(sdvAttrib.Name).Value
+                                                        Catch ex As Exception
+                                                            xstrval = Nothing
+                                                        End Try
+                                                    End If
+
+                                                    objNewSDVFile.Write(vbTab & vbTab & vbTab & " " & sdvAttrib.Name & "=""" & XmlEncode(xstrval) & """")
+
+                                                Next
+                                            End If
+                                            ' The text of "fields" is the text of its descendants,
+                                            ' so only the opening tag is written here. Its
+                                            ' children follow below.
+                                            If subprogParent.InnerText <> "" Then
+                                                objNewSDVFile.Write(">")
+                                                If subprogParent.Name <> "fields" Then
+                                                    objNewSDVFile.Write(XmlEncode(subprogParent.InnerText))
+                                                    objNewSDVFile.Write("</" & subprogParent.Name & ">" & Chr(13) & Chr(10))
+                                                Else
+                                                    objNewSDVFile.Write(Chr(13) & Chr(10))
+                                                End If
+                                            End If
+
+                                            If subprogParent.HasChildNodes Then
+                                                ' This searches the whole edited copy by name, so
+                                                ' elements with the same name elsewhere are
+                                                ' included.
+                                                For Each docChild In objScrubbedDoc.SelectNodes("//" & subprogParent.Name & "/*")
+                                                    objNewSDVFile.Write(vbTab & vbTab & vbTab & vbTab & "<" & docChild.Name)
+
+                                                    If docChild.Attributes.Count > 0 Then
+                                                        For Each sdvAttrib In docChild.Attributes
+                                                            objNewSDVFile.Write(" ")
+
+                                                            subprogGrandchild = objScrubbedDoc.SelectSingleNode("//" & ProgParent.Name & "/" & ProgChild.Name & "/" & subprogChild.Name & "/" & subprogParent.Name & "/" & docChild.Name)
+                                                            If IsNothing(subprogGrandchild) Then
+                                                                xstrval = Nothing
+                                                            Else
+                                                                Try
+                                                                    xstrval = subprogGrandchild.Attributes.GetNamedItem(sdvAttrib.Name).Value
+                                                                Catch ex As Exception
+                                                                    xstrval = Nothing
+                                                                End Try
+                                                            End If
+
+                                                            objNewSDVFile.Write(vbTab & vbTab & vbTab & vbTab & " " & sdvAttrib.Name & "=""" & XmlEncode(xstrval) & """")
+                                                        Next
+                                                    End If
+                                                    ' An empty child is written as an open/close pair,
+                                                    ' not as a self-closing tag.
+                                                    If docChild.InnerText <> "" Then
+                                                        objNewSDVFile.Write(">")
+                                                        objNewSDVFile.Write(XmlEncode(docChild.InnerText))
+                                                        objNewSDVFile.Write("</" & docChild.Name & ">" & Chr(13) & Chr(10))
+                                                    Else
+                                                        objNewSDVFile.Write(">")
+                                                        objNewSDVFile.Write("</" & docChild.Name & ">" & Chr(13) & Chr(10))
+                                                    End If
+                                                Next
+                                                objNewSDVFile.Write(vbTab & vbTab & vbTab & "</" & subprogParent.Name & ">" & Chr(13) & Chr(10))
+                                            End If
+                                        Next
+                                        objNewSDVFile.Write(vbTab & vbTab & "</" & subprogChild.Name & ">" & Chr(13) & Chr(10))
+                                    End If
+
+                                ElseIf subprogChild.HasChildNodes And subprogChild.Name <> "documents" Then
+                                    ' Outside "documents", the children come from the template,
+                                    ' and only their attribute values come from the edited copy.
+                                    For Each fieldNode In objSDVdoc.SelectNodes("//" & subprogChild.Name & "/*")
+
+                                        objNewSDVFile.Write(vbTab & vbTab & vbTab & "<" & fieldNode.Name)
+
+                                        '--write out attributes for subgrandchildren
+                                        If fieldNode.Attributes.Count > 0 Then
+                                            For Each sdvAttrib In fieldNode.Attributes
+                                                objNewSDVFile.Write(" ")
+
+                                                subprogGrandchild = objScrubbedDoc.SelectSingleNode("//" & ProgParent.Name & "/" & ProgChild.Name & "/" & subprogChild.Name & "/" & fieldNode.Name)
+                                                If IsNothing(subprogGrandchild) Then
+                                                    xstrval = Nothing
+                                                Else
+                                                    Try
+                                                        xstrval = subprogGrandchild.Attributes.GetNamedItem(sdvAttrib.Name).Value
+                                                    Catch ex As Exception
+                                                        xstrval = Nothing
+                                                    End Try
+                                                End If
+
+                                                objNewSDVFile.Write(vbTab & vbTab & vbTab & " " & sdvAttrib.Name & "=""" & XmlEncode(xstrval) & """")
+
+                                            Next
+                                        End If
+                                        ' The same "fields" rule applies: write only the opening
+                                        ' tag and let the children supply the content.
+                                        If fieldNode.InnerText <> "" Then
+                                            objNewSDVFile.Write(">")
+                                            If fieldNode.Name <> "fields" Then
+                                                objNewSDVFile.Write(XmlEncode(fieldNode.InnerText))
+                                                objNewSDVFile.Write("</" & fieldNode.Name & ">" & Chr(13) & Chr(10))
+                                            Else
+                                                objNewSDVFile.Write(Chr(13) & Chr(10))
+                                            End If
+                                        End If
+
+                                        If fieldNode.HasChildNodes Then
+                                            ' This search covers the whole template by name, as at
+                                            ' the level above.
+                                            For Each fieldChild In objSDVdoc.SelectNodes("//" & fieldNode.Name & "/*")
+                                                objNewSDVFile.Write(vbTab & vbTab & vbTab & vbTab & "<" & fieldChild.Name)
+
+                                                If fieldChild.Attributes.Count > 0 Then
+                                                    For Each sdvAttrib In fieldChild.Attributes
+                                                        objNewSDVFile.Write(" ")
+
+                                                        subprogGrandchild = objScrubbedDoc.SelectSingleNode("//" & ProgParent.Name & "/" & ProgChild.Name & "/" & subprogChild.Name & "/" & fieldNode.Name & "/" & fieldChild.Name)
+                                                        If IsNothing(subprogGrandchild) Then
+                                                            xstrval = Nothing
+                                                        Else
+                                                            Try
+                                                                xstrval = subprogGrandchild.Attributes.GetNamedItem(sdvAttrib.Name).Value
+                                                            Catch ex As Exception
+                                                                xstrval = Nothing
+                                                            End Try
+                                                        End If
+
+                                                        objNewSDVFile.Write(vbTab & vbTab & vbTab & vbTab & " " & sdvAttrib.Name & "=""" & XmlEncode(xstrval) & """")
+                                                    Next
+                                                End If
+                                                If fieldChild.InnerText <> "" Then
+                                                    objNewSDVFile.Write(">")
+                                                    objNewSDVFile.Write(XmlEncode(fieldChild.InnerText))
+                                                    objNewSDVFile.Write("</" & fieldChild.Name & ">" & Chr(13) & Chr(10))
+                                                Else
+                                                    objNewSDVFile.Write(">")
+                                                    objNewSDVFile.Write("</" & fieldChild.Name & ">" & Chr(13) & Chr(10))
+                                                End If
+                                            Next
+                                            objNewSDVFile.Write(vbTab & vbTab & vbTab & "</" & fieldNode.Name & ">" & Chr(13) & Chr(10))
+                                        Else
+                                            ' A child with no children of its own is self-closed
+                                            ' here.
+                                            objNewSDVFile.Write("/>" & vbTab & Chr(13) & Chr(10))
+                                        End If
+
+                                    Next
+                                Else
+                                    ' Reached when there is no text, no counterpart in the edited
+                                    ' copy, and no children: a self-closing tag.
+                                    objNewSDVFile.Write("/>" & Chr(13) & Chr(10))
+                                End If
+
+                            Next
+                            objNewSDVFile.Write("</" & ProgChild.Name & ">" & Chr(13) & Chr(10) & Chr(13) & Chr(10))
+                        Else   '------------IS NOT A PARENT NODE
+                            ' A child of the root with no children is self-closed and marked with
+                            ' a comment.
+                            objNewSDVFile.Write("/>" & vbTab & "<!-- End Parent Node -->" & Chr(13) & Chr(10) & Chr(13) & Chr(10))
+
+                        End If
+
+                    Next
+                    objNewSDVFile.Write(Chr(13) & Chr(10))
+                End If
+
+                ' WriteLine adds its own line break after the explicit CR LF, which leaves a blank
+                ' line.
+                objNewSDVFile.WriteLine("</" & ProgParent.Name & ">" & Chr(13) & Chr(10))
+                objNewSDVFile.Write(Chr(13) & Chr(10))
+
+NextParent:
+
+            Next
+        Catch ex As Exception
+            objNewSDVFile.Close()
+        End Try
+
+        ' This also runs after the Catch has closed the writer. A second Close on a StreamWriter
+        ' has no effect.
+        objNewSDVFile.Close()
+
+        objScrubbedDoc = Nothing
+        objSDVdoc = Nothing
+
+
+    End Sub
+
+
+
+#End Region
+
+End Module
