@@ -186,9 +186,9 @@ Public Class frmMain
                         ProgressBar1.Value = iProcessed
                         ProgressBar1.Visible = True
 
-                        ' This is the length after the last backslash. For example,
+                        ' This is the length after the last path separator. For example,
                         ' "C:\x\Active\a.xml" gives 17 - 12 = 5, which yields "a.xml".
-                        iLengthEnd = Len(sTEMPNEWSDV_File) - InStrRev(sTEMPNEWSDV_File, "\")
+                        iLengthEnd = Len(sTEMPNEWSDV_File) - InStrRev(sTEMPNEWSDV_File, Path.DirectorySeparatorChar)
                         sShortFileName = Strings.Right(sTEMPNEWSDV_File, iLengthEnd)
                         test = InStr(.GetName(sTEMPNEWSDV_File), ".xml")
 
@@ -232,7 +232,7 @@ Public Class frmMain
                             ReviewPayoffs()
                             lblFileStatus.Text = ""
                             iProcessed += 1
-                            iLengthEnd = Len(sTEMPNEWSDV_File) - InStrRev(sTEMPNEWSDV_File, "\")
+                            iLengthEnd = Len(sTEMPNEWSDV_File) - InStrRev(sTEMPNEWSDV_File, Path.DirectorySeparatorChar)
                             sShortFileName = Strings.Right(sTEMPNEWSDV_File, iLengthEnd)
                             File.Move(sTEMPNEWSDV_File, BACKUP_FOLDER & "\" & sShortFileName)
                         Catch ex As Exception
@@ -408,7 +408,7 @@ Public Class frmMain
         Dim sValue As String = ""
 
         sLookupKey = modReg.RegValue(Microsoft.Win32.RegistryHive.LocalMachine, "SOFTWARE\Sytato Title Guaranty Company\SytatoDocsV", "INIFilePath", sValue)
-        ROOT_PATH = INIAccess.INIRead(sLookupKey, "Settings", "DataLocation", "")
+        ROOT_PATH = modINI.ReadINI(sLookupKey, "Settings", "DataLocation", "")
         txtFolder.Text = ROOT_PATH & "\Data\Files"
 
     End Sub

@@ -42,7 +42,7 @@ Module modBuildSDVFile
             ' An empty folder setting means the current working directory.
             If TEMPSCRUB_FOLDER = "" Then TEMPSCRUB_FOLDER = "."
             ' The new file keeps the edited copy's file name but is written into the temp folder.
-            NEWSDV_FILE = TEMPSCRUB_FOLDER & "\" & SubStrAfterLast(SCRUBDED_FILE, "\")
+            NEWSDV_FILE = TEMPSCRUB_FOLDER & "\" & SubStrAfterLast(SCRUBDED_FILE, Path.DirectorySeparatorChar)
         End If
 
 
