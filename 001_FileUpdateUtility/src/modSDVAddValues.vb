@@ -77,6 +77,7 @@ errorsave:
         ndHudj = dhudj.SelectSingleNode("//hud/L/line1")
         If Not IsNothing(ndHudj) Then
             RemoveNode("L", "line1")
+            dhudj.Load(NEWSDV_FILE)
         End If
 
         dhudj.Save(NEWSDV_FILE)
@@ -607,6 +608,8 @@ errorsave:
         If Not IsNothing(cud) Then
             RemoveNode("L", "line11")
         End If
+        ' RemoveNode saved its changes to the file, so the save below starts from the file.
+        dhud.Load(NEWSDV_FILE)
         wait(25)
         On Error GoTo errorsave
         dhud.Save(NEWSDV_FILE)
@@ -956,6 +959,9 @@ errorsave:
             AlonceMore.ParentNode.RemoveChild(AlonceMore)
         Next
 
+        ' AddNode works on the file, so the removals are written out first and the document is
+        ' reloaded afterwards, or the save below would drop the added nodes.
+        dsave(dhud)
         ' Each name is "GFE2" followed by the number, giving GFE21302 through GFE21311.
         For Icount As Integer = 1302 To 1311
             ndHud = dhud.SelectSingleNode("//hud/O/GFE2" & Icount)
@@ -963,6 +969,7 @@ errorsave:
                 AddNode("GFE2" & Icount, "hud/O")
             End If
         Next
+        dhud.Load(NEWSDV_FILE)
 
         wait(25)
         On Error GoTo errorsave
