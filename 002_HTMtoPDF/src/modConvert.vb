@@ -8,7 +8,7 @@ Module modConvert
     Public Function GetPDFConverter() As EvoPdf.HtmlToPdf.PdfConverter
         'Gets PDF page sixe, margins, page order and the EVO license from HTM.ini
         Dim OPpath As String = Reflection.Assembly.GetExecutingAssembly().Location
-        OPpath = SubStrBeforeLast(OPpath, "\")
+        OPpath = SubStrBeforeLast(OPpath, IO.Path.DirectorySeparatorChar)
         Dim PDFini As String = OPpath & "\HTM.ini"
 
         Dim sPDFLic As String
