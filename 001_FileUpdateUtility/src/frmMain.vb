@@ -625,8 +625,8 @@ Public Class frmMain
         btn519def.Text = "Default Target Path:   " & sFolder & "\SytatoDocsV\SDServer\Data\Files"
         btn5110def.Text = "Default Target Path:   " & Environment.GetEnvironmentVariable("SystemDrive") & "\SytatoDocsV\SDServer\Data\Files"
 
-        txt5110.Text = Nothing
-        txt519.Text = Nothing
+        txt5110.Text = ""
+        txt519.Text = ""
         lblActive.Visible = False
         lblArchive.Visible = False
         lblDeleted.Visible = False
