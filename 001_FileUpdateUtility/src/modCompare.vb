@@ -368,6 +368,8 @@ Module modCompare
             If OuterNodes.Name <> "#comment" Then
                 ValueParent = ldoc1.SelectSingleNode("//hud/" & OuterNodes.Name)
                 If IsNothing(ValueParent) Then
+                    ' Attributes added so far are saved first, since the reload below drops them.
+                    fsave(ldoc1)
                     AddHudNode(OuterNodes.Name, ParentNode.Name)
                     Try
                         ' AddHudNode saved to disk. Without this reload, the final save would
@@ -389,6 +391,7 @@ Module modCompare
                 lElem1 = newnode.GetElementsByTagName(ChildNodes.Name)
                 lElem2 = ElemParent.GetElementsByTagName(ChildNodes.Name)
                 If lElem1.Count = 0 Then
+                    fsave(ldoc1)
                     AddHudNode(ChildNodes.Name, OuterNodes.Name)
                     Try
                         ldoc1.Load(NEWSDV_FILE)
