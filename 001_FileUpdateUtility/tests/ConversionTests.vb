@@ -1,0 +1,163 @@
+Imports System.IO
+
+''' <summary>
+''' Process with the 5.1.9 group chosen: the whole conversion through the window, then the rules
+''' of the steps it runs.
+''' </summary>
+Public Class ConversionTests
+
+    ' A 5.1.9 file: documents and a line at the root, values the template carries over, and
+    ' nodes it does not have.
+    Private Const Old519 As String =
+        "<hud><Z sales-amount=""$250,000.00"" loan-amount=""200,000.00"" />" &
+        "<documents><fields mortgagors_of_record=""John Doe"" Mortgagors-of-record-Payoff-One=""""><requirements>Pay the taxes</requirements></fields></documents>" &
+        "<H settlement-agent=""Acme Title"" /><L><line1101 PrintDetail=""Yes"" /><line1102 payee=""Closer LLC"" /></L>" &
+        "<line808 description=""Appraisal"" buyer-amount=""150"" poc-amount=""50"" POCBy=""Buyer POC"" /><line5 /><filenum>F-1</filenum></hud>"
+
+    <Fact>
+    Public Sub ProcessConvertsTheFolderKeepsBackupsAndSetsAsideBadFiles()
+        Dim files As String = NewFolder("Files")
+        WriteFile(Directory.CreateDirectory(Path.Combine(files, "Active")).FullName, "good.xml", Old519)
+        WriteFile(Path.Combine(files, "Active"), "bad.xml", "<hud><Z")
+        WriteFile(Directory.CreateDirectory(Path.Combine(files, "Archived")).FullName, "old.xml", Old519)
+        Directory.CreateDirectory(Path.Combine(files, "Deleted"))
+        Dim sDate As String = Today.ToString("dddMMMdyyyy")
+
+        Using form As New frmMain(), closer As Timer = CancelDialogs()
+            form.Show()
+            form.txt519.Text = files
+            Application.DoEvents()
+            Assert.False(form.grpbox5110.Enabled)
+            form.cmdProcess.PerformClick()
+
+            Assert.Equal("Number of Active files Processed: 1", form.lblActive.Text)
+            Assert.Equal("Number of Archived files Processed: 1", form.lblArchive.Text)
+        End Using
+
+        Dim converted As XmlDocument = Load(Path.Combine(files, "Active", "good.xml"))
+        Assert.Equal("Acme Title", Attr(converted, "//hud/H", "settlement-agent"))
+        Assert.Equal("Appraisal", Attr(converted, "//hud/L/line808", "description"))
+        Assert.Equal("200", Attr(converted, "//hud/O/GFE808", "amountHUD"))
+        Assert.Equal("250000", Attr(converted, "//hud/Z", "ownerpolamount"))
+        Assert.Equal("Acme Title", Attr(converted, "//hud/L/line1101", "settlement-fee-payee"))
+        Assert.NotNull(converted.SelectSingleNode("//hud/O/GFE21311"))
+        Assert.Null(converted.SelectSingleNode("//filenum"))
+        Assert.True(File.Exists(Path.Combine(files, "BackupActive" & sDate, "good.xml")))
+        Assert.True(File.Exists(Path.Combine(files, "BackupArchived" & sDate, "old.xml")))
+        Assert.True(File.Exists(Path.Combine(files, "BadActive" & sDate, "bad.xml")))
+        Assert.False(Directory.Exists(Path.Combine(files, "oldActive")))
+    End Sub
+
+    <Fact>
+    Public Sub SDVBuildFileFillsTheTemplatesAttributesFromTheOldFile()
+        Dim folder As String = NewFolder()
+        SCRUBDED_FILE = WriteFile(folder, "old.xml", Old519.Replace("<Z sales-amount=""$250,000.00"" loan-amount=""200,000.00"" />", "").Replace("<documents>", "<Z sales-amount=""$250,000.00""><documents>").Replace("</documents>", "</documents></Z>").Replace("<line1102 ", "<line808 description=""Appraisal"" /><line1102 "))
+        TEMPSCRUB_FOLDER = NewFolder("TmpSDV")
+
+        SDVBuildFile()
+
+        Dim built As XmlDocument = Load(NEWSDV_FILE)
+        Assert.Equal("TmpSDV", Path.GetFileName(Path.GetDirectoryName(NEWSDV_FILE.Replace("\", "/"))))
+        Assert.Equal("Appraisal", Attr(built, "//hud/L/line808", "description"))
+        Assert.Equal("", Attr(built, "//hud/L/line808", "GFE"))
+        Assert.Equal("$250,000.00", Attr(built, "//hud/Z", "sales-amount"))
+        Assert.Equal("", Attr(built, "//hud/Z", "loan-amount"))
+        Assert.Equal("Pay the taxes", built.SelectSingleNode("//hud/Z/documents/fields/requirements").InnerText)
+        Assert.NotNull(built.SelectSingleNode("//hud/L/line1131"))
+        Assert.Null(built.SelectSingleNode("//hud/line5"))
+    End Sub
+
+    <Fact>
+    Public Sub CompareSDVFileAddsMissingSectionsAndAttributes()
+        UseDataFile("<hud><L><line808 description=""x"" /></L></hud>")
+
+        CompareSDVFile()
+
+        Dim doc As XmlDocument = Load(NEWSDV_FILE)
+        Assert.NotNull(doc.SelectSingleNode("//hud/H"))
+        Assert.Equal("x", Attr(doc, "//hud/L/line808", "description"))
+        Assert.Equal("", Attr(doc, "//hud/L/line808", "GFE"))
+        Assert.Equal("", Attr(doc, "//hud/L/line1101", "PrintDetail"))
+        Assert.Equal("", Attr(doc, "//hud/O/GFE1302", "B3-amountHUD"))
+        Assert.NotNull(doc.SelectSingleNode("//hud/Z/documents"))
+    End Sub
+
+    <Fact>
+    Public Sub AddNodePlacesALineUnderJKOrLByItsNumber()
+        UseDataFile("<hud><J /><K /><L /></hud>")
+
+        AddNode("line250", "hud/J")
+        AddNode("line450", "hud/K")
+        AddNode("line808", "hud/L")
+        AddNode("line350", "hud")
+
+        Dim doc As XmlDocument = Load(NEWSDV_FILE)
+        Assert.NotNull(doc.SelectSingleNode("/hud/J/line250"))
+        Assert.NotNull(doc.SelectSingleNode("/hud/K/line450"))
+        Assert.Equal("", Attr(doc, "/hud/L/line808", "buyer-amount"))
+        Assert.NotNull(doc.SelectSingleNode("/hud/line350"))
+    End Sub
+
+    <Fact>
+    Public Sub ChkFieldsFillsOnlyMissingText()
+        SCRUBDED_FILE = WriteFile(NewFolder(), "old.xml", "<hud><Z><documents><fields><requirements>New requirement</requirements><exceptions>New exception</exceptions></fields></documents></Z></hud>")
+        UseDataFile("<hud><Z exceptions=""""><requirements>Kept</requirements></Z></hud>")
+
+        chkFields("requirements")
+        chkFields("exceptions")
+
+        Dim doc As XmlDocument = Load(NEWSDV_FILE)
+        Assert.Equal("Kept", doc.SelectSingleNode("//hud/Z/requirements").InnerText)
+        Assert.Equal("New requirement", Attr(doc, "//hud/Z", "requirements"))
+        Assert.Equal("New exception", doc.SelectSingleNode("//hud/Z/exceptions").InnerText)
+        Assert.Equal("New exception", Attr(doc, "//hud/Z", "exceptions"))
+    End Sub
+
+    <Fact>
+    Public Sub Review800bTotalsTheAddendumInto812AndMovesItsEntryToTheFirstFreeLine()
+        UseDataFile("<hud><L>" & Line(812, "Courier", "FedEx", "60") & Line(813, "Survey", "", "100") & Line(814, "Binder", "", "40") & "</L></hud>")
+
+        Review800b()
+
+        Dim doc As XmlDocument = Load(NEWSDV_FILE)
+        Assert.Equal("Total of Addendum", Attr(doc, "//hud/L/line812", "description"))
+        Assert.Equal("800 Section", Attr(doc, "//hud/L/line812", "payee"))
+        Assert.Equal("200", Attr(doc, "//hud/L/line812", "buyer-amount"))
+        Assert.Equal("Courier", Attr(doc, "//hud/L/line815", "description"))
+        Assert.Equal("60", Attr(doc, "//hud/L/line815", "buyer-amount"))
+    End Sub
+
+    <Fact>
+    Public Sub Review900MovesAndTotalsTwoOrThreeFilledLines()
+        ' 905 and 907 filled: 905's entry moves to 906, 905 totals 905 and 907, 999 all three.
+        UseDataFile("<hud><L>" & Line(905, "A", "", "10") & Line(906) & Line(907, "C", "", "30") & Line(999) & "</L></hud>")
+        Review900()
+        Dim doc As XmlDocument = Load(NEWSDV_FILE)
+        Assert.Equal("A", Attr(doc, "//hud/L/line906", "description"))
+        Assert.Equal("10", Attr(doc, "//hud/L/line906", "buyer-amount"))
+        Assert.Equal("Total of Addendum", Attr(doc, "//hud/L/line905", "description"))
+        Assert.Equal("40", Attr(doc, "//hud/L/line905", "buyer-amount"))
+        Assert.Equal("40", Attr(doc, "//hud/L/line999", "buyer-amount"))
+
+        ' All three filled: 905's entry moves to 908, and 905 and 999 carry the total of all three.
+        UseDataFile("<hud><L>" & Line(905, "A", "", "10") & Line(906, "B", "", "20") & Line(907, "C", "", "30") & Line(908) & Line(999) & "</L></hud>")
+        Review900()
+        doc = Load(NEWSDV_FILE)
+        Assert.Equal("A", Attr(doc, "//hud/L/line908", "description"))
+        Assert.Equal("B", Attr(doc, "//hud/L/line906", "description"))
+        Assert.Equal("60", Attr(doc, "//hud/L/line905", "buyer-amount"))
+        Assert.Equal("60", Attr(doc, "//hud/L/line999", "buyer-amount"))
+    End Sub
+
+    <Fact>
+    Public Sub ReviewZAddsPolicyAmountsFromSalesAndLoanAmountsWithoutOverwriting()
+        UseDataFile("<hud><Z sales-amount=""$250,000.00"" loan-amount=""0"" loanterms-amount=""9"" /></hud>")
+
+        ReviewZ()
+
+        Dim doc As XmlDocument = Load(NEWSDV_FILE)
+        Assert.Equal("250000", Attr(doc, "//hud/Z", "ownerpolamount"))
+        Assert.Equal("", Attr(doc, "//hud/Z", "loanpolamount"))
+        Assert.Equal("9", Attr(doc, "//hud/Z", "loanterms-amount"))
+    End Sub
+End Class
