@@ -50,14 +50,14 @@ Public Class ConversionTests
 
     <Fact>
     Public Sub SDVBuildFileFillsTheTemplatesAttributesFromTheOldFile()
-        Dim folder As String = NewFolder()
-        SCRUBDED_FILE = WriteFile(folder, "old.xml", Old519.Replace("<Z sales-amount=""$250,000.00"" loan-amount=""200,000.00"" />", "").Replace("<documents>", "<Z sales-amount=""$250,000.00""><documents>").Replace("</documents>", "</documents></Z>").Replace("<line1102 ", "<line808 description=""Appraisal"" /><line1102 "))
+        SCRUBDED_FILE = WriteFile(NewFolder(), "old.xml", "<hud><Z sales-amount=""$250,000.00""><documents><fields><requirements>Pay the taxes</requirements></fields></documents></Z>" &
+                                  "<L><line808 description=""Appraisal"" /></L><line5 /></hud>")
         TEMPSCRUB_FOLDER = NewFolder("TmpSDV")
 
         SDVBuildFile()
 
+        Assert.Equal(TEMPSCRUB_FOLDER & "\old.xml", NEWSDV_FILE)
         Dim built As XmlDocument = Load(NEWSDV_FILE)
-        Assert.Equal("TmpSDV", Path.GetFileName(Path.GetDirectoryName(NEWSDV_FILE.Replace("\", "/"))))
         Assert.Equal("Appraisal", Attr(built, "//hud/L/line808", "description"))
         Assert.Equal("", Attr(built, "//hud/L/line808", "GFE"))
         Assert.Equal("$250,000.00", Attr(built, "//hud/Z", "sales-amount"))
