@@ -12,7 +12,7 @@ Public Class frmMain
     Private Sub frmMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim Version As Version = System.Reflection.Assembly.GetExecutingAssembly().GetName().Version
 
-        grpbox519.Text = "5.1.9 to 5.1.10 File Update r" & Version.Major & "." & Version.MinorRevision
+        grpbox519.Text = "5.1.9 to 5.1.10 File Update r" & Version.Major & "." & Version.Minor
 
         ' Put form in the middle of the screen
         StartPosition = FormStartPosition.CenterScreen
@@ -59,9 +59,9 @@ Public Class frmMain
             .Description = "Select the SytatoDocs Folder of Files to be Updated"
             .ShowNewFolderButton = False
 
-            ' The dialog starts at txtFolder plus the data subpath. On Cancel, txtFolder keeps its
-            ' old value, which may be empty.
-            .SelectedPath = txtFolder.Text & "\SytatoDocsV\SDServer\Data\Files"
+            ' The dialog starts at the install root plus the data subpath. On Cancel, txtFolder keeps
+            ' its old value, which may be empty.
+            .SelectedPath = sFolder & "\SytatoDocsV\SDServer\Data\Files"
 
             If .ShowDialog = Windows.Forms.DialogResult.OK Then txtFolder.Text = .SelectedPath
 
@@ -115,6 +115,7 @@ Public Class frmMain
         Dim sSubFolders() As String = {"Active", "Archived", "Deleted"}
         Dim sDirectory As String
         Dim iCount As Integer
+        Dim iTries As Integer
         Dim ob_mb_steal_this_code As Boolean
         Dim ob_mb_steal_this_code_again As Boolean
         Dim test As Boolean
@@ -204,9 +205,9 @@ Public Class frmMain
                         '==== Make sure the re-tooled SDV Source
                         xmldoc = New XmlDocument
                         ' Any exception from the load, a step or the backup move sends the
-                        ' original to the Bad folder and skips that file's remaining steps.
-                        ' File.Move throws if the target name already exists, as after a second
-                        ' run on the same day, and that throw is not caught here.
+                        ' original to the Bad folder and skips that file's remaining steps. A file
+                        ' of the same name that an earlier run the same day left in Bad is
+                        ' replaced.
                         Try
                             ' Load only checks that the file parses, since xmldoc is not passed to
                             ' the steps and they work from NEWSDV_FILE. A file that is not
@@ -236,7 +237,7 @@ Public Class frmMain
                             sShortFileName = Strings.Right(sTEMPNEWSDV_File, iLengthEnd)
                             File.Move(sTEMPNEWSDV_File, BACKUP_FOLDER & "\" & sShortFileName)
                         Catch ex As Exception
-                            File.Move(sTEMPNEWSDV_File, sROOTPATHBAD & "\" & sShortFileName)
+                            .MoveFile(sTEMPNEWSDV_File, sROOTPATHBAD & "\" & sShortFileName, True)
                         End Try
 
                         xmldoc = Nothing
@@ -253,20 +254,28 @@ Public Class frmMain
 
                     lblStatus.Text = "Move unprocessed files to " & sDate
                     ' The original subfolder has to be renamed away before TmpSDV can take its
-                    ' name. This loop retries after wait(25) with no limit, so if old<folder>
-                    ' already exists from an earlier run, RenameDirectory keeps failing and the
-                    ' loop never ends.
+                    ' name. Each rename is retried after wait(25) for about a second. If it
+                    ' still fails, as when old<folder> already exists from an earlier run, the
+                    ' error is shown and the run stops, with the converted files left in TmpSDV.
+                    iTries = 0
                     ob_mb_steal_this_code = True
                     While ob_mb_steal_this_code
                         Try
                             .RenameDirectory(sROOTPATH & "\" & sDirectory, "old" & sDirectory)
                             ob_mb_steal_this_code = False
                         Catch ex As Exception
+                            iTries += 1
+                            If iTries = 40 Then
+                                MsgBox(ex.Message, MsgBoxStyle.OkOnly)
+                                cmdProcess.Enabled = True
+                                Exit Sub
+                            End If
                             wait(25)
                             ob_mb_steal_this_code = True
                         End Try
                     End While
 
+                    iTries = 0
                     ob_mb_steal_this_code_again = True
                     While ob_mb_steal_this_code_again
                         Try
@@ -276,6 +285,12 @@ Public Class frmMain
                             .RenameDirectory(TEMPSCRUB_FOLDER, sDirectory)
                             ob_mb_steal_this_code_again = False
                         Catch ex As Exception
+                            iTries += 1
+                            If iTries = 40 Then
+                                MsgBox(ex.Message, MsgBoxStyle.OkOnly)
+                                cmdProcess.Enabled = True
+                                Exit Sub
+                            End If
                             wait(25)
                             ob_mb_steal_this_code_again = True
                         End Try
@@ -366,6 +381,7 @@ Public Class frmMain
     ''' </summary>
     Private Sub GetFormImage()
         Dim g As Graphics = Me.CreateGraphics()
+        If formImage IsNot Nothing Then formImage.Dispose()
         formImage = New Bitmap(Me.Size.Width, Me.Size.Height, g)
         Dim mg As Graphics = Graphics.FromImage(formImage)
         Dim dc1 As IntPtr = g.GetHdc()
@@ -381,6 +397,8 @@ Public Class frmMain
         ' formImage is usable only after mg is released.
         g.ReleaseHdc(dc1)
         mg.ReleaseHdc(dc2)
+        g.Dispose()
+        mg.Dispose()
     End Sub
 
     Private Sub pd_PrintPage(sender As Object, e As System.Drawing.Printing.PrintPageEventArgs) Handles pd.PrintPage
@@ -440,14 +458,14 @@ Public Class frmMain
 
         ' get date
         testdate = DateTime.Now
-        ' hh is the 12-hour clock, so two runs in the same minute, or at the same clock time
-        ' twelve hours apart on one day, produce the same name.
-        sDate = Format(testdate, "dddMMMdyyyyhhmm")
+        ' HH is the 24-hour clock and the seconds are included, so two runs on one day share a
+        ' name only when they start within the same second.
+        sDate = Format(testdate, "dddMMMdyyyyHHmmss")
         sDate = "FilesBAK" & sDate
 
         ' set directory
         sROOTPATH = txtFolder.Text
-        sROOTPATHBKUP = Environment.GetEnvironmentVariable("SystemDrive") & "\SytatoDocsV\z - Installers and Backups\SDVBackup" & Format(testdate, "dddMMMdyyyyhhmm")
+        sROOTPATHBKUP = Environment.GetEnvironmentVariable("SystemDrive") & "\SytatoDocsV\z - Installers and Backups\SDVBackup" & Format(testdate, "dddMMMdyyyyHHmmss")
 
         ' Check for Backup folder and create if needed
         With My.Computer.FileSystem
@@ -471,7 +489,7 @@ Public Class frmMain
         ' build temp directory
         sfilename = txtFolder.Text & "\Data\" & sDate
 
-        TEMPFOLDER = txtFolder.Text & "\Data\Tmp\" & Format(testdate, "dddMMMdyyyyhhmm")
+        TEMPFOLDER = txtFolder.Text & "\Data\Tmp\" & Format(testdate, "dddMMMdyyyyHHmmss")
 
         ' when you find the files directory
         If My.Computer.FileSystem.DirectoryExists(sROOTPATH & "\Active") Then
