@@ -69,21 +69,18 @@ Module modBuildSDVFile
         objNewSDVFile.Write("  -->" & Chr(13) & Chr(10))
         objNewSDVFile.WriteLine()
 
-        '------------OPEN FILES
-        objSDVdoc.Load(SCRUBBER_FILE)
-        ' A load failure here is outside the Try below, so it goes to the caller after the header
-        ' is already written.
-        objScrubbedDoc.Load(SCRUBDED_FILE)
-
-
-        ' Any exception in the walk closes the writer and stops. The file keeps only what was
-        ' written up to that point.
+        ' Any exception in the loads or the walk closes the writer, deletes the unfinished file
+        ' and goes on to the caller.
         Try
+            '------------OPEN FILES
+            objSDVdoc.Load(SCRUBBER_FILE)
+            objScrubbedDoc.Load(SCRUBDED_FILE)
+
             For Each ProgParent In objSDVdoc.ChildNodes
 
-                ' Only the root element gets past this test. The template's declaration and
+                ' Only the root element gets past this test. The template's declaration, DTD and
                 ' top-level comments are replaced by the header above.
-                If ProgParent.Name = "xml" Or ProgParent.Name = "#comment" Then GoTo NextParent
+                If ProgParent.Name = "xml" Or ProgParent.Name = "#comment" Or ProgParent.NodeType = XmlNodeType.DocumentType Then GoTo NextParent
 
                 ' The root is written with no attributes.
                 objNewSDVFile.WriteLine("<" & ProgParent.Name & ">" & Chr(13) & Chr(10))
@@ -92,7 +89,7 @@ Module modBuildSDVFile
 
                     ' The element names come from the template, so the new file follows its layout
                     ' and not the edited copy's.
-                    For Each ProgChild In objSDVdoc.SelectNodes("//" & ProgParent.Name & "/*")
+                    For Each ProgChild In ProgParent.SelectNodes("*")
 
                         ' The tag is left open so the attributes can follow. At this level each
                         ' attribute goes on its own line.
@@ -128,7 +125,7 @@ Module modBuildSDVFile
                         ' takes this branch.
                         If ProgChild.HasChildNodes Then   '----------Is Parent Node a Parent??
                             objNewSDVFile.Write(">" & Chr(13) & Chr(10))
-                            For Each subprogChild In objSDVdoc.SelectNodes("//" & ProgChild.Name & "/*")
+                            For Each subprogChild In ProgChild.SelectNodes("*")
                                 '----DO SAME FOR GRANDCHILD NODES
                                 '------BUILDING PARENT NODE ON NEW SDV FILE
                                 objNewSDVFile.Write(vbTab & vbTab & "<" & subprogChild.Name & " ")
@@ -163,9 +160,10 @@ Module modBuildSDVFile
                                 subprogGrandchild = objScrubbedDoc.SelectSingleNode("//" & ProgParent.Name & "/" & ProgChild.Name & "/" & subprogChild.Name)
 
                                 ' And binds tighter than Or, so this reads: (template text and not
-                                ' "documents") or (counterpart exists and not "documents"). A
-                                ' "documents" element never takes this branch.
-                                If subprogChild.InnerText <> "" And subprogChild.Name <> "documents" Or (Not (IsNothing(subprogGrandchild))) And subprogChild.Name <> "documents" Then
+                                ' "documents") or (counterpart exists and not "documents"), for an
+                                ' element with no child elements in the template. A "documents"
+                                ' element never takes this branch.
+                                If (subprogChild.InnerText <> "" And subprogChild.Name <> "documents" Or (Not (IsNothing(subprogGrandchild))) And subprogChild.Name <> "documents") And IsNothing(subprogChild.SelectSingleNode("*")) Then
                                     objNewSDVFile.Write(">")
 
                                     If subprogChild.Name <> "documents" Then
@@ -184,15 +182,17 @@ Module modBuildSDVFile
                                     End If
 
                                 ElseIf subprogChild.Name = "documents" Then
-                                    If hasFiles = False And subprogGrandchild.HasChildNodes = False Then
-                                        objNewSDVFile.Write(" ")
+                                    ' A "documents" element that the edited copy lacks, or holds
+                                    ' empty, is self-closed.
+                                    If IsNothing(subprogGrandchild) OrElse Not subprogGrandchild.HasChildNodes Then
+                                        objNewSDVFile.Write("/>" & Chr(13) & Chr(10))
                                     Else
                                         objNewSDVFile.Write(">")
                                     End If
 
                                     ' The children of "documents" come from the edited copy and
                                     ' not the template, so its whole document list carries over.
-                                    If subprogGrandchild.HasChildNodes Then
+                                    If Not IsNothing(subprogGrandchild) AndAlso subprogGrandchild.HasChildNodes Then
                                         For Each subprogParent In objScrubbedDoc.SelectNodes("//" & ProgParent.Name & "/" & ProgChild.Name & "/" & subprogChild.Name & "/*")
                                             objNewSDVFile.Write(vbTab & vbTab & vbTab & "<" & subprogParent.Name)
 
@@ -201,10 +201,9 @@ Module modBuildSDVFile
                                                 For Each sdvAttrib In subprogParent.Attributes
                                                     objNewSDVFile.Write(" ")
 
-                                                    ' The lookup goes by element name, so same-named
-                                                    ' siblings all receive the first sibling's attribute
-                                                    ' values.
-                                                    subprogGrandchild = objScrubbedDoc.SelectSingleNode("//" & ProgParent.Name & "/" & ProgChild.Name & "/" & subprogChild.Name & "/" & subprogParent.Name)
+                                                    ' Each entry keeps its own values, also where
+                                                    ' siblings share a name.
+                                                    subprogGrandchild = subprogParent
                                                     If IsNothing(subprogGrandchild) Then
                                                         xstrval = Nothing
                                                     Else
@@ -219,31 +218,31 @@ Module modBuildSDVFile
 
                                                 Next
                                             End If
-                                            ' The text of "fields" is the text of its descendants,
-                                            ' so only the opening tag is written here. Its
-                                            ' children follow below.
-                                            If subprogParent.InnerText <> "" Then
+                                            ' The text of an entry with child elements, such as
+                                            ' "fields", is the text of its descendants, so only the
+                                            ' opening tag is written here. Its children follow
+                                            ' below. An entry with no content is self-closed.
+                                            If subprogParent.HasChildNodes Then
                                                 objNewSDVFile.Write(">")
-                                                If subprogParent.Name <> "fields" Then
+                                                If IsNothing(subprogParent.SelectSingleNode("*")) Then
                                                     objNewSDVFile.Write(XmlEncode(subprogParent.InnerText))
                                                     objNewSDVFile.Write("</" & subprogParent.Name & ">" & Chr(13) & Chr(10))
                                                 Else
                                                     objNewSDVFile.Write(Chr(13) & Chr(10))
                                                 End If
+                                            Else
+                                                objNewSDVFile.Write("/>" & Chr(13) & Chr(10))
                                             End If
 
-                                            If subprogParent.HasChildNodes Then
-                                                ' This searches the whole edited copy by name, so
-                                                ' elements with the same name elsewhere are
-                                                ' included.
-                                                For Each docChild In objScrubbedDoc.SelectNodes("//" & subprogParent.Name & "/*")
+                                            If Not IsNothing(subprogParent.SelectSingleNode("*")) Then
+                                                For Each docChild In subprogParent.SelectNodes("*")
                                                     objNewSDVFile.Write(vbTab & vbTab & vbTab & vbTab & "<" & docChild.Name)
 
                                                     If docChild.Attributes.Count > 0 Then
                                                         For Each sdvAttrib In docChild.Attributes
                                                             objNewSDVFile.Write(" ")
 
-                                                            subprogGrandchild = objScrubbedDoc.SelectSingleNode("//" & ProgParent.Name & "/" & ProgChild.Name & "/" & subprogChild.Name & "/" & subprogParent.Name & "/" & docChild.Name)
+                                                            subprogGrandchild = docChild
                                                             If IsNothing(subprogGrandchild) Then
                                                                 xstrval = Nothing
                                                             Else
@@ -277,7 +276,8 @@ Module modBuildSDVFile
                                 ElseIf subprogChild.HasChildNodes And subprogChild.Name <> "documents" Then
                                     ' Outside "documents", the children come from the template,
                                     ' and only their attribute values come from the edited copy.
-                                    For Each fieldNode In objSDVdoc.SelectNodes("//" & subprogChild.Name & "/*")
+                                    objNewSDVFile.Write(">" & Chr(13) & Chr(10))
+                                    For Each fieldNode In subprogChild.SelectNodes("*")
 
                                         objNewSDVFile.Write(vbTab & vbTab & vbTab & "<" & fieldNode.Name)
 
@@ -301,11 +301,12 @@ Module modBuildSDVFile
 
                                             Next
                                         End If
-                                        ' The same "fields" rule applies: write only the opening
-                                        ' tag and let the children supply the content.
-                                        If fieldNode.InnerText <> "" Then
+                                        ' The same rule applies: for an element with child
+                                        ' elements, write only the opening tag and let the
+                                        ' children supply the content.
+                                        If fieldNode.HasChildNodes Then
                                             objNewSDVFile.Write(">")
-                                            If fieldNode.Name <> "fields" Then
+                                            If IsNothing(fieldNode.SelectSingleNode("*")) Then
                                                 objNewSDVFile.Write(XmlEncode(fieldNode.InnerText))
                                                 objNewSDVFile.Write("</" & fieldNode.Name & ">" & Chr(13) & Chr(10))
                                             Else
@@ -313,10 +314,8 @@ Module modBuildSDVFile
                                             End If
                                         End If
 
-                                        If fieldNode.HasChildNodes Then
-                                            ' This search covers the whole template by name, as at
-                                            ' the level above.
-                                            For Each fieldChild In objSDVdoc.SelectNodes("//" & fieldNode.Name & "/*")
+                                        If Not IsNothing(fieldNode.SelectSingleNode("*")) Then
+                                            For Each fieldChild In fieldNode.SelectNodes("*")
                                                 objNewSDVFile.Write(vbTab & vbTab & vbTab & vbTab & "<" & fieldChild.Name)
 
                                                 If fieldChild.Attributes.Count > 0 Then
@@ -347,13 +346,14 @@ Module modBuildSDVFile
                                                 End If
                                             Next
                                             objNewSDVFile.Write(vbTab & vbTab & vbTab & "</" & fieldNode.Name & ">" & Chr(13) & Chr(10))
-                                        Else
+                                        ElseIf Not fieldNode.HasChildNodes Then
                                             ' A child with no children of its own is self-closed
                                             ' here.
                                             objNewSDVFile.Write("/>" & vbTab & Chr(13) & Chr(10))
                                         End If
 
                                     Next
+                                    objNewSDVFile.Write(vbTab & vbTab & "</" & subprogChild.Name & ">" & Chr(13) & Chr(10))
                                 Else
                                     ' Reached when there is no text, no counterpart in the edited
                                     ' copy, and no children: a self-closing tag.
@@ -383,10 +383,10 @@ NextParent:
             Next
         Catch ex As Exception
             objNewSDVFile.Close()
+            File.Delete(NEWSDV_FILE)
+            Throw
         End Try
 
-        ' This also runs after the Catch has closed the writer. A second Close on a StreamWriter
-        ' has no effect.
         objNewSDVFile.Close()
 
         objScrubbedDoc = Nothing
