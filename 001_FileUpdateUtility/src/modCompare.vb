@@ -10,8 +10,10 @@ Module modCompare
         Try
             d1.Save(NEWSDV_FILE & ".SAV")
         Catch ex As Exception
-            ' The interval is in milliseconds, so this pauses for 2 ms.
+            ' The interval is in milliseconds, so this pauses for 2 ms before the error goes on to
+            ' the caller.
             Call wait(2)
+            Throw
         End Try
         SwitchFiles(NEWSDV_FILE)
     End Sub
@@ -21,12 +23,13 @@ Module modCompare
             d1.Save(NEWSDV_FILE)
         Catch ex As Exception
             Call wait(2)
+            Throw
         End Try
     End Sub
 
     ''' <summary>
-    ''' For example, "data.xml.SAV" replaces "data.xml". Returns True whenever the .SAV file
-    ''' existed, even if the delete or the rename threw.
+    ''' For example, "data.xml.SAV" replaces "data.xml". Returns True when the .SAV file existed
+    ''' and took the data file's place; a failed rename goes on to the caller.
     ''' </summary>
     Function SwitchFiles(ByVal fname As String, Optional ByVal savname As String = ".SAV") As Boolean
         SwitchFiles = False
@@ -45,6 +48,7 @@ Module modCompare
                     .RenameFile(fname & savname, .GetName(fname))
                 Catch ex As Exception
                     Call wait(1)
+                    Throw
                 End Try
                 SwitchFiles = True
             End If
@@ -383,11 +387,13 @@ Module modCompare
             End If
 
             For Each ChildNodes As XmlNode In OuterNodes
+                ' Comments and text in a template section are not elements to add.
+                If ChildNodes.NodeType <> XmlNodeType.Element Then Continue For
                 existChild = False
-                newnode = ldoc1.DocumentElement
+                newnode = ldoc1.SelectSingleNode("//hud/" & OuterNodes.Name)
                 ElemParent = ldoc.DocumentElement
-                ' Searches the whole document by tag name. A child found anywhere, even in another
-                ' section, counts as present.
+                ' Searches the data file's section by tag name, so a child found only in another
+                ' section is added to this one.
                 lElem1 = newnode.GetElementsByTagName(ChildNodes.Name)
                 lElem2 = ElemParent.GetElementsByTagName(ChildNodes.Name)
                 If lElem1.Count = 0 Then
