@@ -118,26 +118,31 @@ errorsave:
                     If Not IsNothing(cAttr) Or Not IsNothing(cAttr2) Then
 
                         catstr1 = ndHud.Attributes.GetNamedItem("description").Value
-                        dcheck = ParseDbl(cAttr.Value)
-                        dcheck2 = ParseDbl(cAttr2.Value)
+                        ' A missing amount counts as 0.
+                        dcheck = ParseDbl(cAttr?.Value)
+                        dcheck2 = ParseDbl(cAttr2?.Value)
 
                         pAttr = ndHud.Attributes.GetNamedItem("rollup")
                         If IsNothing(pAttr) Then
-                            AddNode("rollup", "hud/L/line" & icount)
+                            ndHud.Attributes.Append(dhud.CreateAttribute("rollup"))
                         End If
                         ndHud.Attributes.GetNamedItem("rollup").Value = "1"
                         cAttr6 = ndHud.Attributes.GetNamedItem("GFE")
                         If IsNothing(cAttr6) Then
-                            AddNode("GFE", "hud/L/line" & icount)
+                            ndHud.Attributes.Append(dhud.CreateAttribute("GFE"))
                         End If
                         ndHud.Attributes.GetNamedItem("GFE").Value = "(GFE 3)"
 
                         NdHud2 = dhud.SelectSingleNode("//hud/O/GFE" & icount)
                         If IsNothing(NdHud2) Then
 
+                            ' AddNode works on the file, so the edits so far are saved first and
+                            ' the line is looked up again in the reloaded file.
+                            dsave(dhud)
                             AddNode("GFE" & icount, "hud/O")
                             dhud.Load(NEWSDV_FILE)
                             NdHud2 = dhud.SelectSingleNode("//hud/O/GFE" & icount)
+                            ndHud = dhud.SelectSingleNode("//hud/L/line" & icount)
 
                         End If
                         ' amountHUD is buyer plus POC, with the seller amount left out. Example:
@@ -361,7 +366,13 @@ errorsave:
                     ndHud6.Attributes.GetNamedItem("rollup").Value = "1"
                     ndHud5 = dhud.SelectSingleNode("//hud/O/GFE906")
                     If IsNothing(ndHud5) Then
+                        ' AddNode works on the file, so the edits so far are saved first and the
+                        ' lines in hand are looked up again in the reloaded file.
+                        dsave(dhud)
                         AddNode("GFE906", "hud/O")
+                        dhud.Load(NEWSDV_FILE)
+                        ndHud = dhud.SelectSingleNode("//hud/L/line905")
+                        ndHud6 = dhud.SelectSingleNode("//hud/L/line906")
                         ndHud5 = dhud.SelectSingleNode("//hud/O/GFE906")
                     End If
                     ndHud5.Attributes.GetNamedItem("amountHUD").Value = buy06 + poc06
@@ -396,7 +407,12 @@ errorsave:
                     ndHud7.Attributes.GetNamedItem("rollup").Value = "1"
                     ndHud8 = dhud.SelectSingleNode("//hud/O/GFE907")
                     If IsNothing(ndHud8) Then
+                        dsave(dhud)
                         AddNode("GFE907", "hud/O")
+                        dhud.Load(NEWSDV_FILE)
+                        ndHud = dhud.SelectSingleNode("//hud/L/line905")
+                        ndHud6 = dhud.SelectSingleNode("//hud/L/line906")
+                        ndHud7 = dhud.SelectSingleNode("//hud/L/line907")
                         ndHud8 = dhud.SelectSingleNode("//hud/O/GFE907")
                     End If
                     ndHud8.Attributes.GetNamedItem("amountHUD").Value = buy07 + poc07
@@ -443,7 +459,9 @@ errorsave:
                     ndHud.Attributes.GetNamedItem("GFE").Value = "(GFE 10)"
                     ndHud5 = dhud.SelectSingleNode("//hud/O/GFE906")
                     If IsNothing(ndHud5) Then
-                        AddNode("GFE905", "hud/O")
+                        dsave(dhud)
+                        AddNode("GFE906", "hud/O")
+                        dhud.Load(NEWSDV_FILE)
                         ndHud5 = dhud.SelectSingleNode("//hud/O/GFE906")
                     End If
                     ndHud5.Attributes.GetNamedItem("amountHUD").Value = buy06 + poc06
@@ -470,7 +488,9 @@ errorsave:
                     ndHud5 = dhud.SelectSingleNode("//hud/O/GFE907")
 
                     If IsNothing(ndHud5) Then
-                        AddNode("GFE905", "hud/O")
+                        dsave(dhud)
+                        AddNode("GFE907", "hud/O")
+                        dhud.Load(NEWSDV_FILE)
                         ndHud5 = dhud.SelectSingleNode("//hud/O/GFE907")
                     End If
                     ndHud5.Attributes.GetNamedItem("amountHUD").Value = buy07 + poc07
@@ -498,7 +518,10 @@ errorsave:
                     ndHud6.Attributes.GetNamedItem("GFE").Value = "(GFE 10)"
                     ndHud5 = dhud.SelectSingleNode("//hud/O/GFE905")
                     If IsNothing(ndHud5) Then
-                        AddNode("GFE906", "hud/O")
+                        dsave(dhud)
+                        AddNode("GFE905", "hud/O")
+                        dhud.Load(NEWSDV_FILE)
+                        ndHud = dhud.SelectSingleNode("//hud/L/line905")
                         ndHud5 = dhud.SelectSingleNode("//hud/O/GFE905")
                     End If
                     ndHud5.Attributes.GetNamedItem("amountHUD").Value = buy05 + poc05
@@ -558,7 +581,10 @@ errorsave:
                     ndHud8.Attributes.GetNamedItem("GFE").Value = "(GFE 10)"
                     ndHud9 = dhud.SelectSingleNode("//hud/O/GFE905")
                     If IsNothing(ndHud9) Then
-                        AddNode("GFE908", "hud/O")
+                        dsave(dhud)
+                        AddNode("GFE905", "hud/O")
+                        dhud.Load(NEWSDV_FILE)
+                        ndHud = dhud.SelectSingleNode("//hud/L/line905")
                         ndHud9 = dhud.SelectSingleNode("//hud/O/GFE905")
                     End If
                     ndHud9.Attributes.GetNamedItem("amountHUD").Value = buy05 + poc05
@@ -739,6 +765,8 @@ errorsave:
                     'now find this line in 02 section and add amount
                     NewHud = dhud.SelectSingleNode("//hud/O/GFE" & icount)
                     If IsNothing(NewHud) Then
+                        ' AddNode works on the file, so the edits so far are saved first.
+                        dsave(dhud)
                         AddNode("GFE" & icount, "hud/O")
                         dhud.Load(NEWSDV_FILE)
                         NewHud = dhud.SelectSingleNode("//hud/O/GFE" & icount)
@@ -760,9 +788,13 @@ errorsave:
                 ' include-amount.
                 NewHud = dhud.SelectSingleNode("//hud/O/GFE" & icount)
                 If IsNothing(NewHud) Then
+                    ' AddNode works on the file, so the edits so far are saved first and the line
+                    ' is looked up again in the reloaded file.
+                    dsave(dhud)
                     AddNode("GFE" & icount, "hud/O")
                     dhud.Load(NEWSDV_FILE)
                     NewHud = dhud.SelectSingleNode("//hud/O/GFE" & icount)
+                    ndHud = dhud.SelectSingleNode("//hud/L/line" & icount)
 
                 End If
                 NewAttr = ndHud.Attributes.GetNamedItem("include-amount")
@@ -842,6 +874,8 @@ errorsave:
                     'now find this line in 02 section and add amount
                     NewHud = dhud.SelectSingleNode("//hud/O/GFE" & icount)
                     If IsNothing(NewHud) Then
+                        ' AddNode works on the file, so the edits so far are saved first.
+                        dsave(dhud)
                         AddNode("GFE" & icount, "hud/O")
                         dhud.Load(NEWSDV_FILE)
                         NewHud = dhud.SelectSingleNode("//hud/O/GFE" & icount)
@@ -860,9 +894,13 @@ errorsave:
             If Not IsNothing(ndHud) Then
                 NewHud = dhud.SelectSingleNode("//hud/O/GFE" & icount)
                 If IsNothing(NewHud) Then
+                    ' AddNode works on the file, so the edits so far are saved first and the line
+                    ' is looked up again in the reloaded file.
+                    dsave(dhud)
                     AddNode("GFE" & icount, "hud/O")
                     dhud.Load(NEWSDV_FILE)
                     NewHud = dhud.SelectSingleNode("//hud/O/GFE" & icount)
+                    ndHud = dhud.SelectSingleNode("//hud/L/line" & icount)
                 End If
                 cAttr2 = ndHud.Attributes.GetNamedItem("include-amount")
                 cAttr = ndHud.Attributes.GetNamedItem("buyer-amount")
@@ -886,6 +924,7 @@ errorsave:
                 If IsNothing(ndHud.Attributes.GetNamedItem("POCBy")) Then
                     cAttr3 = dhud.CreateAttribute("POCBy")
                     ndHud.Attributes.Append(cAttr3)
+                    caxstr = ""
                 Else
                     caxstr = ndHud.Attributes.GetNamedItem("POCBy").Value
                 End If
@@ -1068,14 +1107,14 @@ errorsave:
                         ndHud.Attributes.GetNamedItem("Payoff-One-County").Value = newStr
                         brep = True
                     End If
-                ElseIf Not IsNothing(ndHudx) Then
-                    If Not IsNothing(ndHudx.Attributes.GetNamedItem("payoff-one-county")) Then
-                        newStr = ndHudx.Attributes.GetNamedItem("payoff-one-county").Value
-                        If newStr <> Nothing Then
-                            If ndHud.Attributes.GetNamedItem("Payoff-One-County").Value = Nothing Then
-                                ndHud.Attributes.GetNamedItem("Payoff-One-County").Value = newStr
-                                brep = True
-                            End If
+                End If
+            ElseIf Not IsNothing(ndHudx) Then
+                If Not IsNothing(ndHudx.Attributes.GetNamedItem("payoff-one-county")) Then
+                    newStr = ndHudx.Attributes.GetNamedItem("payoff-one-county").Value
+                    If newStr <> Nothing Then
+                        If ndHud.Attributes.GetNamedItem("Payoff-One-County").Value = Nothing Then
+                            ndHud.Attributes.GetNamedItem("Payoff-One-County").Value = newStr
+                            brep = True
                         End If
                     End If
                 End If
