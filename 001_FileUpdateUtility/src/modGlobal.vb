@@ -56,11 +56,12 @@ Module modGlobal
         'loops through all directories under the current sub-directory and 
         'calls the function recursively to copy each, and create its directory
         Try
-            ' Errors in subfolders are ignored, so a copy can be partial.
+            ' An error in a subfolder goes on to the caller, which then knows the copy is partial.
             For Each dirToMove In directory.GetDirectories()
                 CopyDirectory(dirToMove.FullName, sDestination & "\" & dirToMove.FullName.Substring(sOriginal.Length))
             Next
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 

@@ -35,6 +35,7 @@ Module modReg
             If SubKey IsNot Nothing Then
                 ' A missing value reads as an empty string.
                 ReturnValue = CStr(SubKey.GetValue(ValueName))
+                SubKey.Close()
             End If
         Catch ex As Exception
             ErrInfo = ex.Message
