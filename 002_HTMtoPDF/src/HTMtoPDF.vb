@@ -18,10 +18,6 @@ Module HTMtoPDF
 
         Dim winTitle As String
         winTitle = ""
-        ' Reading HTM.ini happens here, before the Try, so a missing or bad setting is not caught
-        ' by the message box below.
-        objPDFConverter = modConvert.GetPDFConverter
-
         Dim docs As String
         Dim inFile As String
         Dim outFile As String
@@ -51,6 +47,8 @@ Module HTMtoPDF
 
 
         Try          'Input file URL and output file nameusage see above for syntex for both (can use both as command line parameters)
+            ' HTM.ini is read inside the Try, so a missing or bad setting shows in the message box.
+            objPDFConverter = modConvert.GetPDFConverter
             'SavePdfFromUrlToFile(string urlToConvert, string outPdfFile)
             objPDFConverter.SavePdfFromUrlToFile(inFile, outFile)
         Catch ex As Exception
