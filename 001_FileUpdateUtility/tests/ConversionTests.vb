@@ -22,6 +22,8 @@ Public Class ConversionTests
         WriteFile(Directory.CreateDirectory(Path.Combine(files, "Archived")).FullName, "old.xml", Old519)
         Directory.CreateDirectory(Path.Combine(files, "Deleted"))
         Dim sDate As String = Today.ToString("dddMMMdyyyy")
+        ' The same bad file, set aside by an earlier run today.
+        WriteFile(Directory.CreateDirectory(Path.Combine(files, "BadActive" & sDate)).FullName, "bad.xml", "<hud")
 
         Using form As New frmMain(), closer As Timer = CancelDialogs()
             form.Show()
@@ -44,8 +46,32 @@ Public Class ConversionTests
         Assert.Null(converted.SelectSingleNode("//filenum"))
         Assert.True(File.Exists(Path.Combine(files, "BackupActive" & sDate, "good.xml")))
         Assert.True(File.Exists(Path.Combine(files, "BackupArchived" & sDate, "old.xml")))
-        Assert.True(File.Exists(Path.Combine(files, "BadActive" & sDate, "bad.xml")))
+        Assert.Equal("<hud><Z", File.ReadAllText(Path.Combine(files, "BadActive" & sDate, "bad.xml")))
         Assert.False(Directory.Exists(Path.Combine(files, "oldActive")))
+    End Sub
+
+    <Fact>
+    Public Sub ProcessStopsWithAMessageWhenTheOldFolderIsLeftFromAnEarlierRun()
+        Dim files As String = NewFolder("Files")
+        WriteFile(Directory.CreateDirectory(Path.Combine(files, "Active")).FullName, "good.xml", Old519)
+        Dim leftOver As String = WriteFile(Directory.CreateDirectory(Path.Combine(files, "oldActive")).FullName, "x.xml", "<hud />")
+        ' Bounds a run that never gives up: after 10 s the old folder goes and the rename can pass.
+        Dim unblock As New Timer With {.Interval = 10000}
+        AddHandler unblock.Tick, Sub() Directory.Delete(Path.Combine(files, "oldActive"), True)
+
+        Using form As New frmMain(), closer As Timer = CancelDialogs()
+            form.Show()
+            form.txt519.Text = files
+            Application.DoEvents()
+            unblock.Start()
+            form.cmdProcess.PerformClick()
+            unblock.Dispose()
+
+            Assert.True(form.cmdProcess.Enabled)
+        End Using
+
+        Assert.True(File.Exists(leftOver))
+        Assert.True(File.Exists(Path.Combine(files, "TmpSDV", "good.xml")))
     End Sub
 
     <Fact>
@@ -65,6 +91,76 @@ Public Class ConversionTests
         Assert.Equal("Pay the taxes", built.SelectSingleNode("//hud/Z/documents/fields/requirements").InnerText)
         Assert.NotNull(built.SelectSingleNode("//hud/L/line1131"))
         Assert.Null(built.SelectSingleNode("//hud/line5"))
+    End Sub
+
+    <Fact>
+    Public Sub SDVBuildFileWritesEachDocumentsEntryWithItsOwnValuesAndChildren()
+        SCRUBDED_FILE = WriteFile(NewFolder(), "old.xml", "<hud><Z><documents>" &
+                                  "<doc id=""1""><page n=""a"">One</page></doc><doc id=""2""><page n=""b"">Two</page><page n=""c"" /></doc>" &
+                                  "<note>Call first</note><blank kind=""x"" /><fields><item v=""1"" /></fields></documents></Z></hud>")
+        TEMPSCRUB_FOLDER = NewFolder("TmpSDV")
+
+        SDVBuildFile()
+
+        Dim docs As XmlNode = Load(NEWSDV_FILE).SelectSingleNode("//hud/Z/documents")
+        Assert.Equal("1 a One|2 b Two c", String.Join("|", docs.SelectNodes("doc").Cast(Of XmlElement).Select(
+                     Function(d) d.GetAttribute("id") & String.Concat(d.SelectNodes("page").Cast(Of XmlElement).Select(Function(p) " " & p.GetAttribute("n") & If(p.InnerText = "", "", " " & p.InnerText))))))
+        Assert.Equal("Call first", docs.SelectSingleNode("note").InnerText)
+        Assert.Equal("x", docs.SelectSingleNode("blank/@kind").Value)
+        Assert.Equal("1", docs.SelectSingleNode("fields/item/@v").Value)
+    End Sub
+
+    <Fact>
+    Public Sub SDVBuildFileClosesAMissingOrEmptyDocumentsElement()
+        TEMPSCRUB_FOLDER = NewFolder("TmpSDV")
+        For Each old As String In {"<hud><Z sales-amount=""1"" /></hud>", "<hud><Z sales-amount=""1""><documents /></Z></hud>"}
+            SCRUBDED_FILE = WriteFile(NewFolder(), "old.xml", old)
+
+            SDVBuildFile()
+
+            Dim built As XmlDocument = Load(NEWSDV_FILE)
+            Assert.False(built.SelectSingleNode("//hud/Z/documents").HasChildNodes)
+            Assert.NotNull(built.SelectSingleNode("//hud/O/GFE1309"))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub SDVBuildFileThrowsAndLeavesNoFileWhenTheOldFileIsNotXml()
+        SCRUBDED_FILE = WriteFile(NewFolder(), "old.xml", "<hud><Z")
+        TEMPSCRUB_FOLDER = NewFolder("TmpSDV")
+
+        Assert.Throws(Of XmlException)(Sub() SDVBuildFile())
+
+        Assert.False(File.Exists(NEWSDV_FILE))
+    End Sub
+
+    <Fact>
+    Public Sub SDVBuildFileAndCompareSDVFileFollowATemplateWithADtdCommentsAndNesting()
+        Dim template As String = SCRUBBER_FILE
+        SCRUBBER_FILE = WriteFile(NewFolder(), "hud.xml", "<!DOCTYPE hud [<!ELEMENT hud ANY>]><hud>" &
+                                  "<Z><party role=""""><name><first v="""" /></name></party></Z><L><!-- lines --><line808 description="""" /><party><name><last v="""" /></name></party></L></hud>")
+        Try
+            SCRUBDED_FILE = WriteFile(NewFolder(), "old.xml", "<hud><Z><party role=""buyer""><name><first v=""Ann"" /></name></party></Z><L><line808 description=""x"" /></L></hud>")
+            TEMPSCRUB_FOLDER = NewFolder("TmpSDV")
+
+            SDVBuildFile()
+
+            Dim built As XmlDocument = Load(NEWSDV_FILE)
+            Assert.Equal("buyer", Attr(built, "/hud/Z/party", "role"))
+            Assert.Equal("Ann", Attr(built, "/hud/Z/party/name/first", "v"))
+            Assert.Equal(1, built.SelectNodes("/hud/Z/party/*").Count)
+            Assert.Equal(1, built.SelectNodes("/hud/Z/party/name/*").Count)
+            Assert.Equal(1, built.SelectNodes("/hud/L/party/name/*").Count)
+
+            ' The comment in L is no element to add, and line808 under H is not the one in L.
+            UseDataFile("<hud><Z /><H><line808 description=""y"" /></H><L /></hud>")
+            CompareSDVFile()
+            Dim doc As XmlDocument = Load(NEWSDV_FILE)
+            Assert.Equal("", Attr(doc, "/hud/L/line808", "description"))
+            Assert.Equal("y", Attr(doc, "/hud/H/line808", "description"))
+        Finally
+            SCRUBBER_FILE = template
+        End Try
     End Sub
 
     <Fact>
@@ -114,6 +210,22 @@ Public Class ConversionTests
     End Sub
 
     <Fact>
+    Public Sub Review800RollsUpLines808To811IntoTheirGFENodes()
+        ' line808 has no poc-amount, rollup or GFE attribute, and O has no GFE808 yet.
+        UseDataFile("<hud><L><line801 /><line808 description=""Appraisal"" buyer-amount=""150"" POCBy=""Buyer POC"" /></L><O /></hud>")
+
+        Review800()
+
+        Dim doc As XmlDocument = Load(NEWSDV_FILE)
+        Assert.Equal("Includes discount point of ", Attr(doc, "//hud/L/line801", "note"))
+        Assert.Equal("1", Attr(doc, "//hud/L/line808", "rollup"))
+        Assert.Equal("(GFE 3)", Attr(doc, "//hud/L/line808", "GFE"))
+        Assert.Equal("", Attr(doc, "//hud/L/line808", "POCBy"))
+        Assert.Equal("150", Attr(doc, "//hud/O/GFE808", "amountHUD"))
+        Assert.Equal("Appraisal", Attr(doc, "//hud/O/GFE808", "description"))
+    End Sub
+
+    <Fact>
     Public Sub Review800bTotalsTheAddendumInto812AndMovesItsEntryToTheFirstFreeLine()
         UseDataFile("<hud><L>" & Line(812, "Courier", "FedEx", "60") & Line(813, "Survey", "", "100") & Line(814, "Binder", "", "40") & "</L></hud>")
 
@@ -147,6 +259,48 @@ Public Class ConversionTests
         Assert.Equal("B", Attr(doc, "//hud/L/line906", "description"))
         Assert.Equal("60", Attr(doc, "//hud/L/line905", "buyer-amount"))
         Assert.Equal("60", Attr(doc, "//hud/L/line999", "buyer-amount"))
+
+        ' Lines marked GFE roll up into their GFE node, which is added when O lacks it: with 906
+        ' and 907 filled, 905 totals them; with 905 and 907, 905's entry moves down into 906.
+        UseDataFile("<hud><L>" & Line(905) & Line(906, "B", "", "20").Replace("GFE=""""", "GFE=""GFE""") & Line(907, "C", "", "30") & Line(999) & "</L><O /></hud>")
+        Review900()
+        doc = Load(NEWSDV_FILE)
+        Assert.Equal("20", Attr(doc, "//hud/O/GFE906", "amountHUD"))
+        Assert.Equal("(GFE 10)", Attr(doc, "//hud/L/line906", "GFE"))
+        Assert.Equal("50", Attr(doc, "//hud/L/line905", "buyer-amount"))
+
+        UseDataFile("<hud><L>" & Line(905, "A", "", "10").Replace("GFE=""""", "GFE=""GFE""") & Line(906) & Line(907, "C", "", "30") & Line(999) & "</L><O /></hud>")
+        Review900()
+        doc = Load(NEWSDV_FILE)
+        Assert.Equal("10", Attr(doc, "//hud/O/GFE905", "amountHUD"))
+        Assert.Equal("(GFE 10)", Attr(doc, "//hud/L/line906", "GFE"))
+        Assert.Equal("Total of Addendum", Attr(doc, "//hud/L/line905", "description"))
+    End Sub
+
+    <Fact>
+    Public Sub Review1200And1300RollUpIncludedAmountsIntoTheirGFENodes()
+        UseDataFile("<hud><L>" & Line(1206, "Recording").Replace("seller", "include-amount=""100"" seller") &
+                    Line(1209, "Tax stamps").Replace("seller", "include-amount=""500"" poc-amount=""75"" seller").Replace("poc-amount="""" POCBy=""""", "POCBy=""Buyer POC""") & "</L><O /></hud>")
+        Review1200()
+        Dim doc As XmlDocument = Load(NEWSDV_FILE)
+        Assert.Equal("Rollup to 1201", Attr(doc, "//hud/L/line1206", "GFE"))
+        Assert.Equal("100", Attr(doc, "//hud/O/GFE1206", "B2-amountHUD"))
+        Assert.Equal("Rollup to 1201", Attr(doc, "//hud/L/line1209", "GFE"))
+        Assert.Equal("Buyer", Attr(doc, "//hud/L/line1209", "POCBy"))
+        Assert.Equal("575", Attr(doc, "//hud/O/GFE1209", "amountHUD"))
+
+        ' line1309 has no POCBy of its own after line1308's Buyer POC.
+        UseDataFile("<hud><L>" & Line(1302, "Survey").Replace("seller", "include-amount=""50"" seller") &
+                    Line(1308, "Pest").Replace("seller", "include-amount=""400"" poc-amount=""60"" seller").Replace("poc-amount="""" POCBy=""""", "POCBy=""Buyer POC""") &
+                    "<line1309 description=""Repair"" payee="""" include-amount=""100"" poc-amount=""5"" GFE="""" rollup="""" /></L><O /></hud>")
+        Review1300()
+        doc = Load(NEWSDV_FILE)
+        Assert.Equal("No Cap", Attr(doc, "//hud/L/line1302", "GFE"))
+        Assert.Equal("50", Attr(doc, "//hud/O/GFE1302", "B3-amountHUD"))
+        Assert.Equal("Buyer", Attr(doc, "//hud/L/line1308", "POCBy"))
+        Assert.Equal("460", Attr(doc, "//hud/O/GFE1308", "B3-amountHUD"))
+        Assert.Equal("", Attr(doc, "//hud/L/line1309", "POCBy"))
+        Assert.Equal("100", Attr(doc, "//hud/O/GFE1309", "B3-amountHUD"))
     End Sub
 
     <Fact>

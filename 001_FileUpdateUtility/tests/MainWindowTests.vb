@@ -29,7 +29,7 @@ Public Class MainWindowTests
     Public Sub WindowOpensWithItsTexts()
         Dim version As Version = GetType(frmMain).Assembly.GetName().Version
         Assert.Equal("SytatoDocs", form.Text)
-        Assert.Equal("5.1.9 to 5.1.10 File Update r" & version.Major & "." & version.MinorRevision, form.grpbox519.Text)
+        Assert.Equal("5.1.9 to 5.1.10 File Update r" & version.Major & "." & version.Minor, form.grpbox519.Text)
         Assert.Equal(Today.ToLongDateString, form.lblDate.Text)
         Assert.Equal("Waiting...", form.lblStatus.Text)
         Assert.Equal("Default Target Path:   " & Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles) & "\SytatoDocsV\SDServer\Data\Files", form.btn519def.Text)

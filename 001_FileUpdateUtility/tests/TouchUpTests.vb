@@ -40,6 +40,16 @@ Public Class TouchUpTests
         Dim backup As String = Directory.GetDirectories(Path.Combine(drive, "SytatoDocsV", "z - Installers and Backups")).Single()
         Assert.StartsWith("SDVBackup", Path.GetFileName(backup))
         Assert.Equal(Converted, File.ReadAllText(Path.Combine(backup, "Active", "a.xml")))
+
+        ' A second run a moment later makes a backup of its own and keeps the first.
+        Threading.Thread.Sleep(1100)
+        Using form As New frmMain(), closer As Timer = CancelDialogs()
+            form.Show()
+            form.btn5110def.PerformClick()
+            form.cmdProcess.PerformClick()
+        End Using
+        Assert.Equal(2, Directory.GetDirectories(Path.Combine(drive, "SytatoDocsV", "z - Installers and Backups")).Length)
+        Assert.Equal(Converted, File.ReadAllText(Path.Combine(backup, "Active", "a.xml")))
     End Sub
 
     <Fact>
@@ -99,6 +109,11 @@ Public Class TouchUpTests
         Assert.Equal("Alice", Attr(doc, "//hud/Z/documents/fields", "Mortgagors-of-record-Payoff-One"))
         Assert.Equal("Broward", Attr(doc, "//hud/Z/documents/fields", "Payoff-One-County"))
         Assert.Equal("12", Attr(doc, "//hud/Z/documents/fields", "Payoff-One-Book"))
+
+        ' A name missing from Z's fields comes from hud/documents/fields.
+        UseDataFile("<hud><documents><fields payoff-one-county=""Dade"" /></documents><Z><documents><fields Payoff-One-County="""" /></documents></Z></hud>")
+        ReviewPayoffs()
+        Assert.Equal("Dade", Attr(Load(NEWSDV_FILE), "//hud/Z/documents/fields", "Payoff-One-County"))
     End Sub
 
     <Fact>
