@@ -84,7 +84,7 @@ Public Class frmMain
             ' If either path is empty, the location is read from the registry and INI file,
             ' replacing txtFolder.
             If txtFolder.Text = Nothing Or txt5110.Text = Nothing Then
-                getDataLocacation()
+                getDataLocation()
             End If
             rebuildfolder()
         ElseIf Not grpbox5110.Enabled And grpbox519.Enabled Then
@@ -116,8 +116,8 @@ Public Class frmMain
         Dim sDirectory As String
         Dim iCount As Integer
         Dim iTries As Integer
-        Dim ob_mb_steal_this_code As Boolean
-        Dim ob_mb_steal_this_code_again As Boolean
+        Dim bRenameOldPending As Boolean
+        Dim bRenameTmpPending As Boolean
         Dim test As Boolean
         Dim xmldoc As Xml.XmlDocument
 
@@ -258,11 +258,11 @@ Public Class frmMain
                     ' still fails, as when old<folder> already exists from an earlier run, the
                     ' error is shown and the run stops, with the converted files left in TmpSDV.
                     iTries = 0
-                    ob_mb_steal_this_code = True
-                    While ob_mb_steal_this_code
+                    bRenameOldPending = True
+                    While bRenameOldPending
                         Try
                             .RenameDirectory(sROOTPATH & "\" & sDirectory, "old" & sDirectory)
-                            ob_mb_steal_this_code = False
+                            bRenameOldPending = False
                         Catch ex As Exception
                             iTries += 1
                             If iTries = 40 Then
@@ -271,19 +271,19 @@ Public Class frmMain
                                 Exit Sub
                             End If
                             wait(25)
-                            ob_mb_steal_this_code = True
+                            bRenameOldPending = True
                         End Try
                     End While
 
                     iTries = 0
-                    ob_mb_steal_this_code_again = True
-                    While ob_mb_steal_this_code_again
+                    bRenameTmpPending = True
+                    While bRenameTmpPending
                         Try
                             ' RenameDirectory takes a bare name, so TmpSDV becomes
                             ' Files\<sDirectory>. Whatever the steps left in TEMPSCRUB_FOLDER is
                             ' now the converted subfolder.
                             .RenameDirectory(TEMPSCRUB_FOLDER, sDirectory)
-                            ob_mb_steal_this_code_again = False
+                            bRenameTmpPending = False
                         Catch ex As Exception
                             iTries += 1
                             If iTries = 40 Then
@@ -292,7 +292,7 @@ Public Class frmMain
                                 Exit Sub
                             End If
                             wait(25)
-                            ob_mb_steal_this_code_again = True
+                            bRenameTmpPending = True
                         End Try
                     End While
 
@@ -392,7 +392,7 @@ Public Class frmMain
         Dim top As Integer = h - left
         Dim b As Long
 
-        b = BitBlt(dc2, 0, 0, (Me.ClientRectangle.Width + w), (Me.ClientRectangle.Height + h), dc1, (0 - left), (0 - top), 13369376)
+        b = BitBlt(dc2, 0, 0, (Me.ClientRectangle.Width + w), (Me.ClientRectangle.Height + h), dc1, (0 - left), (0 - top), CopyPixelOperation.SourceCopy)
         ' Each Graphics must get its handle back through ReleaseHdc before it can draw again.
         ' formImage is usable only after mg is released.
         g.ReleaseHdc(dc1)
@@ -412,7 +412,7 @@ Public Class frmMain
     Private Sub rebuild()
         lblStatus.Text = "Rebuilding..."
         If txtFolder.Text = Nothing Or txt5110.Text = Nothing Then
-            getDataLocacation()
+            getDataLocation()
         End If
         rebuildfolder()
     End Sub
@@ -421,7 +421,7 @@ Public Class frmMain
     ''' The registry value INIFilePath names the INI file. Its Settings/DataLocation entry is the
     ''' folder above Data, matching the fallback in rebuildfolder.
     ''' </summary>
-    Private Sub getDataLocacation()
+    Private Sub getDataLocation()
         Dim sLookupKey As String
         Dim sValue As String = ""
 
