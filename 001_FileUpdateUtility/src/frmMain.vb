@@ -193,7 +193,7 @@ Public Class frmMain
                         sShortFileName = Strings.Right(sTEMPNEWSDV_File, iLengthEnd)
                         test = InStr(.GetName(sTEMPNEWSDV_File), ".xml")
 
-                        SCRUBDED_FILE = sTEMPNEWSDV_File
+                        SCRUBBED_FILE = sTEMPNEWSDV_File
                         lblFileStatus.Text = .GetName(sTEMPNEWSDV_File)
 
                         ' Copy file to be current file version

@@ -3,7 +3,7 @@ Imports System.IO
 
 ''' <summary>
 ''' Builds the new settings file by walking the element structure of SCRUBBER_FILE and filling
-''' attribute values from SCRUBDED_FILE at the same element path.
+''' attribute values from SCRUBBED_FILE at the same element path.
 ''' </summary>
 Module modBuildSDVFile
 
@@ -36,20 +36,20 @@ Module modBuildSDVFile
 
         ' With no edited copy named, the new file is placed beside the template, with "NEW" joined
         ' to the name taken before ".xml".
-        If SCRUBDED_FILE = "" Then
+        If SCRUBBED_FILE = "" Then
             NEWSDV_FILE = SubStrBefore(SCRUBBER_FILE, ".xml") & "NEW.xml"
         Else
             ' An empty folder setting means the current working directory.
             If TEMPSCRUB_FOLDER = "" Then TEMPSCRUB_FOLDER = "."
             ' The new file keeps the edited copy's file name but is written into the temp folder.
-            NEWSDV_FILE = TEMPSCRUB_FOLDER & "\" & SubStrAfterLast(SCRUBDED_FILE, Path.DirectorySeparatorChar)
+            NEWSDV_FILE = TEMPSCRUB_FOLDER & "\" & SubStrAfterLast(SCRUBBED_FILE, Path.DirectorySeparatorChar)
         End If
 
 
         ' This must come after the NEWSDV_FILE choice above, because that branch tests for the
         ' empty name. With no edited copy, the template is its own value source, so each attribute
         ' keeps the template's value.
-        If SCRUBDED_FILE = "" Then SCRUBDED_FILE = SCRUBBER_FILE
+        If SCRUBBED_FILE = "" Then SCRUBBED_FILE = SCRUBBER_FILE
 
         ' CreateText is Shared, so the unassigned variable only qualifies the call. It creates the
         ' file, or overwrites an existing one, as UTF-8.
@@ -74,7 +74,7 @@ Module modBuildSDVFile
         Try
             '------------OPEN FILES
             objSDVdoc.Load(SCRUBBER_FILE)
-            objScrubbedDoc.Load(SCRUBDED_FILE)
+            objScrubbedDoc.Load(SCRUBBED_FILE)
 
             For Each ProgParent In objSDVdoc.ChildNodes
 

@@ -24,7 +24,7 @@ Module modCheckVals
         Dim xstrval As String = ""
 
         '------------OPEN FILES
-        version5SDV.Load(SCRUBDED_FILE)
+        version5SDV.Load(SCRUBBED_FILE)
         objNewSDV.Load(NEWSDV_FILE)
 
         subprogParent = version5SDV.SelectSingleNode("//hud/Z/documents/fields/" & xfield)
@@ -62,7 +62,7 @@ Module modCheckVals
 
             ' The edited copy is saved as well, even though it is only read, so it is
             ' re-serialised by XmlDocument.
-            version5SDV.Save(SCRUBDED_FILE)
+            version5SDV.Save(SCRUBBED_FILE)
             objNewSDV.Save(NEWSDV_FILE)
         End If
 

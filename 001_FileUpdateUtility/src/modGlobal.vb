@@ -11,7 +11,7 @@ Module modGlobal
     ''' </summary>
     Public ROOT_PATH = System.AppDomain.CurrentDomain.BaseDirectory
     Public SCRUBBER_FILE As String = ROOT_PATH & "hud.xml"
-    Public SCRUBDED_FILE As String = ""
+    Public SCRUBBED_FILE As String = ""
     Public SDV_FILE As String = ""
     Public NEWSDV_FILE As String = ""
     Public REPORT_FILE As String = ROOT_PATH & "SDVElementsAttributes.txt"

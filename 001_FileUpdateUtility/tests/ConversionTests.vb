@@ -76,7 +76,7 @@ Public Class ConversionTests
 
     <Fact>
     Public Sub SDVBuildFileFillsTheTemplatesAttributesFromTheOldFile()
-        SCRUBDED_FILE = WriteFile(NewFolder(), "old.xml", "<hud><Z sales-amount=""$250,000.00""><documents><fields><requirements>Pay the taxes</requirements></fields></documents></Z>" &
+        SCRUBBED_FILE = WriteFile(NewFolder(), "old.xml", "<hud><Z sales-amount=""$250,000.00""><documents><fields><requirements>Pay the taxes</requirements></fields></documents></Z>" &
                                   "<L><line808 description=""Appraisal"" /></L><line5 /></hud>")
         TEMPSCRUB_FOLDER = NewFolder("TmpSDV")
 
@@ -95,7 +95,7 @@ Public Class ConversionTests
 
     <Fact>
     Public Sub SDVBuildFileWritesEachDocumentsEntryWithItsOwnValuesAndChildren()
-        SCRUBDED_FILE = WriteFile(NewFolder(), "old.xml", "<hud><Z><documents>" &
+        SCRUBBED_FILE = WriteFile(NewFolder(), "old.xml", "<hud><Z><documents>" &
                                   "<doc id=""1""><page n=""a"">One</page></doc><doc id=""2""><page n=""b"">Two</page><page n=""c"" /></doc>" &
                                   "<note>Call first</note><blank kind=""x"" /><fields><item v=""1"" /></fields></documents></Z></hud>")
         TEMPSCRUB_FOLDER = NewFolder("TmpSDV")
@@ -114,7 +114,7 @@ Public Class ConversionTests
     Public Sub SDVBuildFileClosesAMissingOrEmptyDocumentsElement()
         TEMPSCRUB_FOLDER = NewFolder("TmpSDV")
         For Each old As String In {"<hud><Z sales-amount=""1"" /></hud>", "<hud><Z sales-amount=""1""><documents /></Z></hud>"}
-            SCRUBDED_FILE = WriteFile(NewFolder(), "old.xml", old)
+            SCRUBBED_FILE = WriteFile(NewFolder(), "old.xml", old)
 
             SDVBuildFile()
 
@@ -126,7 +126,7 @@ Public Class ConversionTests
 
     <Fact>
     Public Sub SDVBuildFileThrowsAndLeavesNoFileWhenTheOldFileIsNotXml()
-        SCRUBDED_FILE = WriteFile(NewFolder(), "old.xml", "<hud><Z")
+        SCRUBBED_FILE = WriteFile(NewFolder(), "old.xml", "<hud><Z")
         TEMPSCRUB_FOLDER = NewFolder("TmpSDV")
 
         Assert.Throws(Of XmlException)(Sub() SDVBuildFile())
@@ -140,7 +140,7 @@ Public Class ConversionTests
         SCRUBBER_FILE = WriteFile(NewFolder(), "hud.xml", "<!DOCTYPE hud [<!ELEMENT hud ANY>]><hud>" &
                                   "<Z><party role=""""><name><first v="""" /></name></party></Z><L><!-- lines --><line808 description="""" /><party><name><last v="""" /></name></party></L></hud>")
         Try
-            SCRUBDED_FILE = WriteFile(NewFolder(), "old.xml", "<hud><Z><party role=""buyer""><name><first v=""Ann"" /></name></party></Z><L><line808 description=""x"" /></L></hud>")
+            SCRUBBED_FILE = WriteFile(NewFolder(), "old.xml", "<hud><Z><party role=""buyer""><name><first v=""Ann"" /></name></party></Z><L><line808 description=""x"" /></L></hud>")
             TEMPSCRUB_FOLDER = NewFolder("TmpSDV")
 
             SDVBuildFile()
@@ -196,7 +196,7 @@ Public Class ConversionTests
 
     <Fact>
     Public Sub ChkFieldsFillsOnlyMissingText()
-        SCRUBDED_FILE = WriteFile(NewFolder(), "old.xml", "<hud><Z><documents><fields><requirements>New requirement</requirements><exceptions>New exception</exceptions></fields></documents></Z></hud>")
+        SCRUBBED_FILE = WriteFile(NewFolder(), "old.xml", "<hud><Z><documents><fields><requirements>New requirement</requirements><exceptions>New exception</exceptions></fields></documents></Z></hud>")
         UseDataFile("<hud><Z exceptions=""""><requirements>Kept</requirements></Z></hud>")
 
         chkFields("requirements")
