@@ -26,7 +26,6 @@ Module modBuildSDVFile
         Dim fieldNode As XmlNode, fieldChild As XmlNode
         Dim sdvAttrib As XmlAttribute
         Dim xstrval As String = ""
-        Dim objFiles As System.IO.File
         Dim objNewSDVFile As System.IO.StreamWriter
 
         Dim hasFiles As Boolean = True
@@ -51,22 +50,21 @@ Module modBuildSDVFile
         ' keeps the template's value.
         If SCRUBBED_FILE = "" Then SCRUBBED_FILE = SCRUBBER_FILE
 
-        ' CreateText is Shared, so the unassigned variable only qualifies the call. It creates the
-        ' file, or overwrites an existing one, as UTF-8.
-        objNewSDVFile = objFiles.CreateText(NEWSDV_FILE)
+        ' CreateText creates the file, or overwrites an existing one, as UTF-8.
+        objNewSDVFile = File.CreateText(NEWSDV_FILE)
 
         ' This header is written by hand because the declaration and comments of the template are
         ' skipped below.
-        objNewSDVFile.Write("<?xml version=""1.0"" encoding=""utf-8"" ?>" & Chr(13) & Chr(10))
-        objNewSDVFile.Write("<!--  " & Chr(13) & Chr(10))
-        objNewSDVFile.Write("      DTD Added SytatoDocs 5.1.10" & Chr(13) & Chr(10))
-        objNewSDVFile.Write("      Encoding Declaration Added " & Chr(13) & Chr(10))
-        objNewSDVFile.Write("  -->" & Chr(13) & Chr(10))
-        objNewSDVFile.Write("<!--  " & Chr(13) & Chr(10))
-        objNewSDVFile.Write("      Nodes Added 5.1.10 " & Chr(13) & Chr(10))
-        objNewSDVFile.Write("      813-822,899, 906-915,999, 1211-1220,1299, 1312-1321,1399 Added - " & Chr(13) & Chr(10))
-        objNewSDVFile.Write("      Attributes added programmatically" & Chr(13) & Chr(10))
-        objNewSDVFile.Write("  -->" & Chr(13) & Chr(10))
+        objNewSDVFile.Write("<?xml version=""1.0"" encoding=""utf-8"" ?>" & vbCrLf)
+        objNewSDVFile.Write("<!--  " & vbCrLf)
+        objNewSDVFile.Write("      DTD Added SytatoDocs 5.1.10" & vbCrLf)
+        objNewSDVFile.Write("      Encoding Declaration Added " & vbCrLf)
+        objNewSDVFile.Write("  -->" & vbCrLf)
+        objNewSDVFile.Write("<!--  " & vbCrLf)
+        objNewSDVFile.Write("      Nodes Added 5.1.10 " & vbCrLf)
+        objNewSDVFile.Write("      813-822,899, 906-915,999, 1211-1220,1299, 1312-1321,1399 Added - " & vbCrLf)
+        objNewSDVFile.Write("      Attributes added programmatically" & vbCrLf)
+        objNewSDVFile.Write("  -->" & vbCrLf)
         objNewSDVFile.WriteLine()
 
         ' Any exception in the loads or the walk closes the writer, deletes the unfinished file
@@ -83,7 +81,7 @@ Module modBuildSDVFile
                 If ProgParent.Name = "xml" Or ProgParent.Name = "#comment" Or ProgParent.NodeType = XmlNodeType.DocumentType Then GoTo NextParent
 
                 ' The root is written with no attributes.
-                objNewSDVFile.WriteLine("<" & ProgParent.Name & ">" & Chr(13) & Chr(10))
+                objNewSDVFile.WriteLine("<" & ProgParent.Name & ">" & vbCrLf)
                 '------BUILDING ROOT NODE ON NEW SDV FILE
                 If ProgParent.HasChildNodes Then
 
@@ -98,7 +96,7 @@ Module modBuildSDVFile
                         '----------Write Parent Node Attributes to File
                         If ProgChild.Attributes.Count > 0 Then
                             For Each sdvAttrib In ProgChild.Attributes
-                                objNewSDVFile.Write(Chr(13) & Chr(10))
+                                objNewSDVFile.Write(vbCrLf)
                                 ' The value is looked up by the same path in the edited copy. When
                                 ' siblings share a name, only the first match is used.
                                 subprogParent = objScrubbedDoc.SelectSingleNode("//" & ProgParent.Name & "/" & ProgChild.Name)
@@ -124,7 +122,7 @@ Module modBuildSDVFile
                         ' HasChildNodes counts text nodes too, so an element with only text also
                         ' takes this branch.
                         If ProgChild.HasChildNodes Then   '----------Is Parent Node a Parent??
-                            objNewSDVFile.Write(">" & Chr(13) & Chr(10))
+                            objNewSDVFile.Write(">" & vbCrLf)
                             For Each subprogChild In ProgChild.SelectNodes("*")
                                 '----DO SAME FOR GRANDCHILD NODES
                                 '------BUILDING PARENT NODE ON NEW SDV FILE
@@ -176,16 +174,16 @@ Module modBuildSDVFile
                                             objNewSDVFile.Write(XmlEncode(subprogGrandchild.InnerText))
                                         End If
 
-                                        objNewSDVFile.Write("</" & subprogChild.Name & ">" & Chr(13) & Chr(10))
+                                        objNewSDVFile.Write("</" & subprogChild.Name & ">" & vbCrLf)
                                     Else
-                                        objNewSDVFile.Write(Chr(13) & Chr(10))
+                                        objNewSDVFile.Write(vbCrLf)
                                     End If
 
                                 ElseIf subprogChild.Name = "documents" Then
                                     ' A "documents" element that the edited copy lacks, or holds
                                     ' empty, is self-closed.
                                     If IsNothing(subprogGrandchild) OrElse Not subprogGrandchild.HasChildNodes Then
-                                        objNewSDVFile.Write("/>" & Chr(13) & Chr(10))
+                                        objNewSDVFile.Write("/>" & vbCrLf)
                                     Else
                                         objNewSDVFile.Write(">")
                                     End If
@@ -226,12 +224,12 @@ Module modBuildSDVFile
                                                 objNewSDVFile.Write(">")
                                                 If IsNothing(subprogParent.SelectSingleNode("*")) Then
                                                     objNewSDVFile.Write(XmlEncode(subprogParent.InnerText))
-                                                    objNewSDVFile.Write("</" & subprogParent.Name & ">" & Chr(13) & Chr(10))
+                                                    objNewSDVFile.Write("</" & subprogParent.Name & ">" & vbCrLf)
                                                 Else
-                                                    objNewSDVFile.Write(Chr(13) & Chr(10))
+                                                    objNewSDVFile.Write(vbCrLf)
                                                 End If
                                             Else
-                                                objNewSDVFile.Write("/>" & Chr(13) & Chr(10))
+                                                objNewSDVFile.Write("/>" & vbCrLf)
                                             End If
 
                                             If Not IsNothing(subprogParent.SelectSingleNode("*")) Then
@@ -261,22 +259,22 @@ Module modBuildSDVFile
                                                     If docChild.InnerText <> "" Then
                                                         objNewSDVFile.Write(">")
                                                         objNewSDVFile.Write(XmlEncode(docChild.InnerText))
-                                                        objNewSDVFile.Write("</" & docChild.Name & ">" & Chr(13) & Chr(10))
+                                                        objNewSDVFile.Write("</" & docChild.Name & ">" & vbCrLf)
                                                     Else
                                                         objNewSDVFile.Write(">")
-                                                        objNewSDVFile.Write("</" & docChild.Name & ">" & Chr(13) & Chr(10))
+                                                        objNewSDVFile.Write("</" & docChild.Name & ">" & vbCrLf)
                                                     End If
                                                 Next
-                                                objNewSDVFile.Write(vbTab & vbTab & vbTab & "</" & subprogParent.Name & ">" & Chr(13) & Chr(10))
+                                                objNewSDVFile.Write(vbTab & vbTab & vbTab & "</" & subprogParent.Name & ">" & vbCrLf)
                                             End If
                                         Next
-                                        objNewSDVFile.Write(vbTab & vbTab & "</" & subprogChild.Name & ">" & Chr(13) & Chr(10))
+                                        objNewSDVFile.Write(vbTab & vbTab & "</" & subprogChild.Name & ">" & vbCrLf)
                                     End If
 
                                 ElseIf subprogChild.HasChildNodes And subprogChild.Name <> "documents" Then
                                     ' Outside "documents", the children come from the template,
                                     ' and only their attribute values come from the edited copy.
-                                    objNewSDVFile.Write(">" & Chr(13) & Chr(10))
+                                    objNewSDVFile.Write(">" & vbCrLf)
                                     For Each fieldNode In subprogChild.SelectNodes("*")
 
                                         objNewSDVFile.Write(vbTab & vbTab & vbTab & "<" & fieldNode.Name)
@@ -308,9 +306,9 @@ Module modBuildSDVFile
                                             objNewSDVFile.Write(">")
                                             If IsNothing(fieldNode.SelectSingleNode("*")) Then
                                                 objNewSDVFile.Write(XmlEncode(fieldNode.InnerText))
-                                                objNewSDVFile.Write("</" & fieldNode.Name & ">" & Chr(13) & Chr(10))
+                                                objNewSDVFile.Write("</" & fieldNode.Name & ">" & vbCrLf)
                                             Else
-                                                objNewSDVFile.Write(Chr(13) & Chr(10))
+                                                objNewSDVFile.Write(vbCrLf)
                                             End If
                                         End If
 
@@ -339,44 +337,44 @@ Module modBuildSDVFile
                                                 If fieldChild.InnerText <> "" Then
                                                     objNewSDVFile.Write(">")
                                                     objNewSDVFile.Write(XmlEncode(fieldChild.InnerText))
-                                                    objNewSDVFile.Write("</" & fieldChild.Name & ">" & Chr(13) & Chr(10))
+                                                    objNewSDVFile.Write("</" & fieldChild.Name & ">" & vbCrLf)
                                                 Else
                                                     objNewSDVFile.Write(">")
-                                                    objNewSDVFile.Write("</" & fieldChild.Name & ">" & Chr(13) & Chr(10))
+                                                    objNewSDVFile.Write("</" & fieldChild.Name & ">" & vbCrLf)
                                                 End If
                                             Next
-                                            objNewSDVFile.Write(vbTab & vbTab & vbTab & "</" & fieldNode.Name & ">" & Chr(13) & Chr(10))
+                                            objNewSDVFile.Write(vbTab & vbTab & vbTab & "</" & fieldNode.Name & ">" & vbCrLf)
                                         ElseIf Not fieldNode.HasChildNodes Then
                                             ' A child with no children of its own is self-closed
                                             ' here.
-                                            objNewSDVFile.Write("/>" & vbTab & Chr(13) & Chr(10))
+                                            objNewSDVFile.Write("/>" & vbTab & vbCrLf)
                                         End If
 
                                     Next
-                                    objNewSDVFile.Write(vbTab & vbTab & "</" & subprogChild.Name & ">" & Chr(13) & Chr(10))
+                                    objNewSDVFile.Write(vbTab & vbTab & "</" & subprogChild.Name & ">" & vbCrLf)
                                 Else
                                     ' Reached when there is no text, no counterpart in the edited
                                     ' copy, and no children: a self-closing tag.
-                                    objNewSDVFile.Write("/>" & Chr(13) & Chr(10))
+                                    objNewSDVFile.Write("/>" & vbCrLf)
                                 End If
 
                             Next
-                            objNewSDVFile.Write("</" & ProgChild.Name & ">" & Chr(13) & Chr(10) & Chr(13) & Chr(10))
+                            objNewSDVFile.Write("</" & ProgChild.Name & ">" & vbCrLf & vbCrLf)
                         Else   '------------IS NOT A PARENT NODE
                             ' A child of the root with no children is self-closed and marked with
                             ' a comment.
-                            objNewSDVFile.Write("/>" & vbTab & "<!-- End Parent Node -->" & Chr(13) & Chr(10) & Chr(13) & Chr(10))
+                            objNewSDVFile.Write("/>" & vbTab & "<!-- End Parent Node -->" & vbCrLf & vbCrLf)
 
                         End If
 
                     Next
-                    objNewSDVFile.Write(Chr(13) & Chr(10))
+                    objNewSDVFile.Write(vbCrLf)
                 End If
 
                 ' WriteLine adds its own line break after the explicit CR LF, which leaves a blank
                 ' line.
-                objNewSDVFile.WriteLine("</" & ProgParent.Name & ">" & Chr(13) & Chr(10))
-                objNewSDVFile.Write(Chr(13) & Chr(10))
+                objNewSDVFile.WriteLine("</" & ProgParent.Name & ">" & vbCrLf)
+                objNewSDVFile.Write(vbCrLf)
 
 NextParent:
 
