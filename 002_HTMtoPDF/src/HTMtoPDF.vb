@@ -12,7 +12,7 @@ Module HTMtoPDF
 
         Dim s() As String
         s = System.Environment.GetCommandLineArgs()
-        Dim i As Short, s1 As String, s2 As String, Msg As String, sPDFLic As String
+        Dim i As Short
         Dim objPDFConverter As EvoPdf.HtmlToPdf.PdfConverter
 
 
@@ -21,7 +21,6 @@ Module HTMtoPDF
         Dim docs As String
         Dim inFile As String
         Dim outFile As String
-        Dim logDir As String
         docs = ""
         inFile = ""
         outFile = ""

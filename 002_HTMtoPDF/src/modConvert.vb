@@ -31,8 +31,7 @@ Module modConvert
         ' Enum.Parse needs a member name, matched case-sensitively, or a number. A missing key
         ' gives an empty string, which throws, so pageSize, pageOrientation and compressionLevel
         ' must all be set.
-        Dim pdfPageSize As EvoPdf.HtmlToPdf.PdfPageSize = CType(System.Enum.Parse(GetType(EvoPdf.HtmlToPdf.PdfPageSize), sPDFs), EvoPdf.HtmlToPdf.PdfPageSize)
-        oPDFc.PdfDocumentOptions.PdfPageSize = pdfPageSize
+        oPDFc.PdfDocumentOptions.PdfPageSize = CType(System.Enum.Parse(GetType(EvoPdf.HtmlToPdf.PdfPageSize), sPDFs), EvoPdf.HtmlToPdf.PdfPageSize)
 
         sPDFo = modINI.ReadINI(PDFini, "Page", "pageOrientation", "")
         oPDFc.PdfDocumentOptions.PdfPageOrientation = CType(System.Enum.Parse(GetType(EvoPdf.HtmlToPdf.PdfPageOrientation), sPDFo), EvoPdf.HtmlToPdf.PdfPageOrientation)
