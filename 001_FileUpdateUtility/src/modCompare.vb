@@ -127,15 +127,15 @@ Module modCompare
             If nodeName <> "O" Then
                 'Put them in their proper location
                 If InStr(nodeName, "line") Then
-                    Dim odd1 As Integer
+                    Dim iLineNumber As Integer
                     ' Examples: line705 goes to L, line250 to J, line450 to K. Numbers 310-399 and
                     ' 610-700 stay at the root. A name with no digits gives 0 and is not moved.
-                    odd1 = Val(Replace(nodeName, "line", ""))
-                    If (odd1 > 700) Then
+                    iLineNumber = Val(Replace(nodeName, "line", ""))
+                    If (iLineNumber > 700) Then
                         CheckNode("L", nodeName)
-                    ElseIf (odd1 >= 100 And odd1 < 310) Then
+                    ElseIf (iLineNumber >= 100 And iLineNumber < 310) Then
                         CheckNode("J", nodeName)
-                    ElseIf (odd1 >= 400 And odd1 < 610) Then
+                    ElseIf (iLineNumber >= 400 And iLineNumber < 610) Then
                         CheckNode("K", nodeName)
                     End If
                 ElseIf InStr(nodeName, "GFE") Then
